@@ -158,7 +158,7 @@ L18:
     ''' GetDeliveryPotential reads cell values from this layer, so setting it replaces the raster
     ''' built by ComputeDistanceToStreams.
     ''' </summary>
-    Public Property DistanceToStream() As ESRI.ArcGIS.Carto.IRasterLayer
+    Public Property DistanceToStream() As ESRI.ArcGIS.Carto.IRasterLayer Implements ISedimentModel.DistanceToStream
         Get
             On Error GoTo L0
             Const c_sEventName As String = "ISedimentModel_DistanceToStream"
@@ -183,7 +183,7 @@ L0:
     ''' Scales the decay in CalcDelPot. RunRasterAnalysis overwrites it from the parameter form on
     ''' every run.
     ''' </summary>
-    Public Property MaxDeliveryDistance() As Short
+    Public Property MaxDeliveryDistance() As Short Implements ISedimentModel.MaxDeliveryDistance
         Get
             On Error GoTo L0
             Const c_sEventName As String = "ISedimentModel_MaxDeliveryDistance"
@@ -210,7 +210,7 @@ L0:
     ''' The Default* values are passed as fallbacks to the field readers in GetSedimentProduction.
     ''' They are kept for the life of the instance and are not cleared by StopSession.
     ''' </summary>
-    Public WriteOnly Property DefaultRoadAge() As Short
+    Public WriteOnly Property DefaultRoadAge() As Short Implements ISedimentModel.DefaultRoadAge
         Set(ByVal Value As Short)
             On Error GoTo L0
             Const c_sEventName As String = "ISedimentmodel_DefaultRoadAge"
@@ -223,7 +223,7 @@ L0:
         End Set
     End Property
 
-    Public WriteOnly Property DefaultSlopeCover() As Short
+    Public WriteOnly Property DefaultSlopeCover() As Short Implements ISedimentModel.DefaultSlopeCover
         Set(ByVal Value As Short)
             On Error GoTo L0
             Const c_sEventName As String = "ISedimentModel_DefaultSlopeCover"
@@ -236,7 +236,7 @@ L0:
         End Set
     End Property
 
-    Public WriteOnly Property DefaultRoadWidth() As Short
+    Public WriteOnly Property DefaultRoadWidth() As Short Implements ISedimentModel.DefaultRoadWidth
         Set(ByVal Value As Short)
             On Error GoTo L0
             Const c_sEventName As String = "ISedimentmodel_DefaultRoadWidth"
@@ -248,7 +248,7 @@ L0:
             Exit Property
         End Set
     End Property
-    Public WriteOnly Property DefaultRoadGrade() As Short
+    Public WriteOnly Property DefaultRoadGrade() As Short Implements ISedimentModel.DefaultRoadGrade
         Set(ByVal Value As Short)
             On Error GoTo L0
             Const c_sEventName As String = "ISedimentmodel_DefaultRoadGrade"
@@ -260,7 +260,7 @@ L0:
             Exit Property
         End Set
     End Property
-    Public WriteOnly Property DefaultRoadSurface() As String
+    Public WriteOnly Property DefaultRoadSurface() As String Implements ISedimentModel.DefaultRoadSurface
         Set(ByVal Value As String)
             On Error GoTo L0
             Const c_sEventName As String = "iSedimentmodel_DefaultRoadSurface"
@@ -272,7 +272,7 @@ L0:
             Exit Property
         End Set
     End Property
-    Public WriteOnly Property DefaultRoadTraffic() As String
+    Public WriteOnly Property DefaultRoadTraffic() As String Implements ISedimentModel.DefaultRoadTraffic
         Set(ByVal Value As String)
             On Error GoTo L0
             Const c_sEventName As String = "Isedimentmodel_DefaultRoadTraffic"
@@ -469,7 +469,7 @@ L0:
         'delivery potential of a given distance to stream
         On Error GoTo L0
         Const c_sEventName As String = "ISedimentModel_GetDeliveryPotential"
-        Dim sDist As String = GetCellValue(m_pDTSRasLyr, pQueryPoint)
+        Dim sDist As String = ModelUtil.GetCellValue(m_pDTSRasLyr, pQueryPoint)
 
         If StrComp(sDist, "NoData", CompareMethod.Text) <> 0 Then
             GetDeliveryPotential = CalcDelPot(CDbl(sDist))

@@ -27,6 +27,15 @@ Friend Module Sediment
         ''' </summary>
         Function GetDeliveryPotential(ByRef pQueryPoint As IPoint) As Double
 
+        Property DistanceToStream() As ESRI.ArcGIS.Carto.IRasterLayer
+        Property MaxDeliveryDistance() As Short
+        WriteOnly Property DefaultRoadAge() As Short
+        WriteOnly Property DefaultRoadGrade() As Short
+        WriteOnly Property DefaultRoadSurface() As String
+        WriteOnly Property DefaultRoadTraffic() As String
+        WriteOnly Property DefaultRoadWidth() As Short
+        WriteOnly Property DefaultSlopeCover() As Short
+
     End Interface
 
 End Module

@@ -140,7 +140,7 @@ Public Class clsExt
             ' Must provide a UID for an implementation of IPersistStream or IPersistPropertyBag
             ' When the client wants to save objects, this extension object will be asked to save
             ' its state inthe document that contains this 
-            Dim pID As UID
+            Dim pID As New UID
             pID.Value = "RSA option values"
             Return pID
         End Get

@@ -400,43 +400,43 @@ Err.Number, Err.Source, Err.Description, _
 4, 0, 0, 0, 0)
 	End Function
 
-    Public WriteOnly Property DefaultRoadAge() As Short
+    Public WriteOnly Property DefaultRoadAge() As Short Implements ISedimentModel.DefaultRoadAge
         Set(ByVal Value As Short)
 
         End Set
     End Property
 
-    Public WriteOnly Property DefaultRoadGrade() As Short
+    Public WriteOnly Property DefaultRoadGrade() As Short Implements ISedimentModel.DefaultRoadGrade
         Set(ByVal Value As Short)
 
         End Set
     End Property
 
-    Public WriteOnly Property DefaultRoadSurface() As String
+    Public WriteOnly Property DefaultRoadSurface() As String Implements ISedimentModel.DefaultRoadSurface
         Set(ByVal Value As String)
 
         End Set
     End Property
 
-    Public WriteOnly Property DefaultRoadTraffic() As String
+    Public WriteOnly Property DefaultRoadTraffic() As String Implements ISedimentModel.DefaultRoadTraffic
         Set(ByVal Value As String)
 
         End Set
     End Property
 
-    Public WriteOnly Property DefaultRoadWidth() As Short
+    Public WriteOnly Property DefaultRoadWidth() As Short Implements ISedimentModel.DefaultRoadWidth
         Set(ByVal Value As Short)
 
         End Set
     End Property
 
-    Public WriteOnly Property DefaultSlopeCover() As Short
+    Public WriteOnly Property DefaultSlopeCover() As Short Implements ISedimentModel.DefaultSlopeCover
         Set(ByVal Value As Short)
 
         End Set
     End Property
 
-    Public Property DistanceToStream() As IRasterLayer
+    Public Property DistanceToStream() As IRasterLayer Implements ISedimentModel.DistanceToStream
         Get
 
         End Get
@@ -453,7 +453,7 @@ Err.Number, Err.Source, Err.Description, _
 
     End Function
 
-    Public Property MaxDeliveryDistance() As Short
+    Public Property MaxDeliveryDistance() As Short Implements ISedimentModel.MaxDeliveryDistance
         Get
 
         End Get

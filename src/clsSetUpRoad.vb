@@ -403,14 +403,14 @@ L0:
 352:    Do Until pFtr Is Nothing
 353:        pPline = pFtr.Shape
             '   from end point
-355:        sCellValue = GetCellValue(pDemLayer, pPline.FromPoint)
+355:        sCellValue = Util.GetCellValue(pDemLayer, pPline.FromPoint)
 356:        If StrComp(sCellValue, "NoData", vbTextCompare) Then
                 ' assume throughout application that if the DEM has no data, then can't support correct operation
 357:            pFtr.Value(lFromPtZIndx) = (CDbl(sCellValue))
 358:
             End If
             '   to end point
-360:        sCellValue = GetCellValue(pDemLayer, pPline.ToPoint)
+360:        sCellValue = Util.GetCellValue(pDemLayer, pPline.ToPoint)
 361:        If StrComp(sCellValue, "NoData", vbTextCompare) Then
                 ' assume throughout application that if the DEM has no data, then can't support correct operation
 362:            pFtr.Value(lToPtZIndx) = (CDbl(sCellValue))

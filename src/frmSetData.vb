@@ -91,6 +91,36 @@ Friend Class frmSetData
 
 	End Sub
 
+	Private Sub btnNext_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+		If m_iCurrentIndex < lsbIds.Items.Count - 1 Then
+			m_iCurrentIndex = m_iCurrentIndex + 1
+
+			' Update the HeadLine
+			lsbIds.SetSelected(m_iCurrentIndex, True)
+			lblHead.Text = "Select " & VB6.GetItemString(lsbIds, m_iCurrentIndex) & " Layer"
+			' Configure the Add / Remove method
+			If "" = VB6.GetItemString(lsbUserDecisions, m_iCurrentIndex) Then
+				btnAdd.Enabled = True
+				btnRemove.Enabled = False
+			Else
+				btnAdd.Enabled = False
+				btnRemove.Enabled = True
+			End If
+			btnBack.Enabled = True
+			' Check if at last index
+			If m_iCurrentIndex = lsbIds.Items.Count - 1 Then
+				btnNext.Text = "Finish"
+			End If
+		ElseIf ValidateLayers() Then
+			m_pParent.ReceiveLayers(VB6.GetItemString(lsbUserDecisions, 0), VB6.GetItemString(lsbUserDecisions, 1), VB6.GetItemString(lsbUserDecisions, 2), VB6.GetItemString(lsbUserDecisions, 3), ckbCopy.CheckState)
+			m_bSucces = True
+			Me.Hide()
+		Else
+			MsgBox("Assign a layer to every id before finishing")
+		End If
+
+	End Sub
+
 	Private Sub btnCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnCancel.Click
 
         ' The form is only hidden, so a reused DefInstance keeps its assignments.
