@@ -14,6 +14,7 @@ Namespace ESRI.ArcGIS.Carto
         Public Event ItemDeleted(ByVal Item As Object)
     End Class
     Public Class InvalidArea : End Class
+    Public Class SimpleRenderer : End Class
 End Namespace
 Namespace ESRI.ArcGIS.Display
     Public Class SimpleMarkerSymbol : End Class

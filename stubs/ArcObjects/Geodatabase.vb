@@ -16,7 +16,6 @@ End Namespace
 Namespace ESRI.ArcGIS.Carto
     Public Class FeatureLayer : End Class
     Public Class FeatureCache : End Class
-    Public Class SimpleRenderer : End Class
 End Namespace
 Namespace ESRI.ArcGIS.Editor
     Public Class FeatureSnap : End Class
