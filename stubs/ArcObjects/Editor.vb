@@ -1,0 +1,50 @@
+' Stand-in for the map program's editor extension (Editor): edit sessions and operations go to the
+' edited workspace's own session (IWorkspaceEdit); the snap environment holds its agents in a list.
+Imports ESRI.ArcGIS.Geodatabase
+
+Namespace ESRI.ArcGIS.Editor
+    <Runtime.InteropServices.ProgId("esriEditor.editor")>
+    Public Class Editor
+        Implements esriSystem.IExtension, IEditor, ISnapEnvironment
+        Private m_Workspace As IWorkspaceEdit
+        Public ReadOnly Property SnapAgents As New List(Of ISnapAgent)
+        Public Property SnapTolerance As Double Implements ISnapEnvironment.SnapTolerance
+        Public Property SnapToleranceUnits As esriSnapToleranceUnits Implements ISnapEnvironment.SnapToleranceUnits
+
+        Public ReadOnly Property Name As String Implements esriSystem.IExtension.Name
+            Get
+                Return "ESRI Object Editor"
+            End Get
+        End Property
+        Public Sub Startup(ByRef initializationData As Object) Implements esriSystem.IExtension.Startup
+        End Sub
+        Public Sub Shutdown() Implements esriSystem.IExtension.Shutdown
+        End Sub
+
+        Public ReadOnly Property EditState As esriEditState Implements IEditor.EditState
+            Get
+                Return If(m_Workspace IsNot Nothing AndAlso m_Workspace.IsBeingEdited, esriEditState.esriStateEditing, esriEditState.esriStateNotEditing)
+            End Get
+        End Property
+        Public Sub StartEditing(ByVal workspace As IWorkspace) Implements IEditor.StartEditing
+            m_Workspace = CType(workspace, IWorkspaceEdit)
+            m_Workspace.StartEditing(True)
+        End Sub
+        Public Sub StopEditing(ByVal saveChanges As Boolean) Implements IEditor.StopEditing
+            If m_Workspace IsNot Nothing Then m_Workspace.StopEditing(saveChanges)
+        End Sub
+        Public Sub StartOperation() Implements IEditor.StartOperation
+            m_Workspace.StartEditOperation()
+        End Sub
+        Public Sub StopOperation(ByVal menuText As String) Implements IEditor.StopOperation
+            m_Workspace.StopEditOperation()
+        End Sub
+
+        Public Sub AddSnapAgent(ByVal snapAgent As ISnapAgent) Implements ISnapEnvironment.AddSnapAgent
+            SnapAgents.Add(snapAgent)
+        End Sub
+        Public Sub ClearSnapAgents() Implements ISnapEnvironment.ClearSnapAgents
+            SnapAgents.Clear()
+        End Sub
+    End Class
+End Namespace
