@@ -56,6 +56,7 @@ Namespace ErrorHandlerUI
         Private ReadOnly m_Text As New TextBox With {.Multiline = True, .ReadOnly = True, .Dock = DockStyle.Fill, .ScrollBars = ScrollBars.Both}
         Public Sub New()
             Text = "Error"
+            Name = "ErrorDialog"
             Controls.Add(m_Text)
         End Sub
         Public Sub AppendErrorText(ByVal text As String)

@@ -243,7 +243,7 @@ End Namespace
 
 Namespace ESRI.ArcGIS.Carto
     Public Class RasterLayer
-        Implements IRasterLayer, IIdentify, IDataset, IGeoDataset, IRasterProps
+        Implements IRasterLayer, IDataLayer, IIdentify, IDataset, IGeoDataset, IRasterProps
         Private m_Raster As DataSourcesRaster.Raster
         Public Property Name As String = "" Implements ILayer.Name
         Public Property Visible As Boolean = True Implements ILayer.Visible
