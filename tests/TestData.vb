@@ -65,7 +65,8 @@ Public Module TestData
         Dim text As New Text.StringBuilder
         text.AppendLine("ncols " & cols).AppendLine("nrows " & rows).AppendLine("xllcorner 0").AppendLine("yllcorner 0")
         text.AppendLine("cellsize " & cell.ToString(Globalization.CultureInfo.InvariantCulture)).AppendLine("NODATA_value -9999")
-        For r = rows - 1 To 0 Step -1
+        For row = rows - 1 To 0 Step -1
+            Dim r = row
             Dim values = Enumerable.Range(0, cols).Select(Function(c) If(z((c + 0.5) * cell, (r + 0.5) * cell), -9999.0).ToString(Globalization.CultureInfo.InvariantCulture))
             text.AppendLine(String.Join(" ", values))
         Next

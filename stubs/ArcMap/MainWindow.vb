@@ -73,7 +73,12 @@ Public Class MainWindow
     Private Function CommandItem(ByVal item As ToolStripItem, ByVal command As ICommand) As ToolStripItem
         item.Text = command.Caption
         m_Items(item) = command
-        AddHandler item.Click, Sub() m_App.Click(command)
+        AddHandler item.Click, Sub()
+                                   m_App.Click(command)
+                                   ' Mono leaves the window disabled when a modal dialog ends by hiding.
+                                   Enabled = False
+                                   Enabled = True
+                               End Sub
         Return item
     End Function
 
@@ -134,7 +139,7 @@ Public Class MainWindow
         If TypeOf shape Is IPoint Then
             Dim p = toPixel(shape)
             g.DrawRectangle(pen, p.X - 3, p.Y - 3, 6, 6)
-        ElseIf TypeOf shape Is IGeometryCollection Then
+        ElseIf TypeOf shape Is IGeometryCollection AndAlso CType(shape, IGeometryCollection).GeometryCount > 1 Then
             Dim parts = CType(shape, IGeometryCollection)
             For i = 0 To parts.GeometryCount - 1
                 DrawShape(g, toPixel, parts.Geometry(i), pen)

@@ -261,7 +261,7 @@ Namespace ESRI.ArcGIS.Geodatabase
                 For Each r In m_Rows.Values
                     If r(1) IsNot Nothing Then e.ExpandToInclude(CType(r(1), NG.Geometry).EnvelopeInternal)
                 Next
-                Return Wrap(Fac.ToGeometry(e), esriGeometryType.esriGeometryEnvelope)
+                Return Env(e)
             End Get
         End Property
         Public ReadOnly Property FeatureCount(ByVal queryFilter As IQueryFilter) As Integer Implements IFeatureClass.FeatureCount
