@@ -73,20 +73,46 @@ Public Module TestData
         IO.File.WriteAllText(IO.Path.Combine(folder, name & ".asc"), text.ToString())
     End Sub
 
+    ''' <summary>A polyline with one part for each array of x, y pairs.</summary>
+    Public Function Parts(ByVal ParamArray paths()() As Double) As IPolyline
+        Dim pl As IGeometryCollection = New Polyline
+        For Each xy In paths
+            pl.AddGeometry(Line(xy))
+        Next
+        Return pl
+    End Function
+
+    Public Function Height(ByVal x As Double, ByVal y As Double) As Double
+        Return 100 + 0.1 * Math.Abs(x - 200) + 0.05 * y
+    End Function
+
+    ''' <summary>The DEM's value at a point: the height at the centre of its 10 m cell.</summary>
+    Public Function CellHeight(ByVal x As Double, ByVal y As Double) As Double
+        Return Height(Math.Floor(x / 10) * 10 + 5, Math.Floor(y / 10) * 10 + 5)
+    End Function
+
     ''' <summary>
-    ''' 400 m square in meters: a valley along x = 200 falling to the south, a stream in it, two
-    ''' roads and one culvert.
+    ''' 400 m square in meters, vertices on cell centres: a valley along x = 200 falling to the
+    ''' south with a stream in it; road A running downhill across the valley, road B drawn uphill
+    ''' from A's lower end, a two-part road D, and road E ending inside A; one culvert.
     ''' </summary>
     Public Function Standard() As String
         Dim folder = NewFolder()
-        WriteDem(folder, "dem", 40, 40, 10, Function(x, y) 100 + 0.1 * Math.Abs(x - 200) + 0.05 * y)
+        WriteDem(folder, "dem", 40, 40, 10, Function(x, y) Height(x, y))
         Dim streams = CreateClass(folder, "streams", esriGeometryType.esriGeometryPolyline)
         Add(streams, Line(200, 0, 200, 400))
         Dim roads = CreateClass(folder, "roads", esriGeometryType.esriGeometryPolyline, "grade")
-        Add(roads, Line(60, 260, 340, 240), "grade", 3)
-        Add(roads, Line(340, 240, 360, 100), "grade", 5)
+        Add(roads, Line(65, 255, 335, 245), "grade", 3)
+        Add(roads, Line(355, 105, 335, 245), "grade", 5)
+        Add(roads, Parts({105, 345, 105, 305}, {125, 345, 125, 305}), "grade", 7)
+        Add(roads, Line(165, 355, 165, 255 - 10 * 100 / 270), "grade", 9)
         Dim culverts = CreateClass(folder, "culverts", esriGeometryType.esriGeometryPoint)
         Add(culverts, Pt(280, 245))
         Return folder
+    End Function
+
+    ''' <summary>A shapefile as saved on disk: each feature's vertices and attributes.</summary>
+    Public Function Rows(ByVal folder As String, ByVal name As String) As List(Of NetTopologySuite.Features.Feature)
+        Return NetTopologySuite.IO.Esri.Shapefile.ReadAllFeatures(IO.Path.Combine(folder, name & ".shp")).ToList()
     End Function
 End Module
