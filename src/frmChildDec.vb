@@ -124,13 +124,13 @@ Friend Class frmChildDec
             'Get the segment number of the selected feature
             lValue = pFeat.Value(pFeat.Fields.FindField("RSAID"))
 
-            'Add the parent feature
+            'Add the downstream feature
             If Exists(lsbList1.SelectedIndex, lValue) = True Then
-                'Parent already Exixts
-                 MsgBox(lValue & " is already a parent, removing it from child list!")
-            Else
                 'Set the value in the list box to the correct segment ID
                 SetItemString(lsbList2, lsbList1.SelectedIndex, lValue)
+            Else
+                'Not one of the ditch's downstream segments
+                 MsgBox(lValue & " is not a downstream segment of this ditch!")
             End If
         End If
 

@@ -49,6 +49,13 @@ Public Class Host
         Click("clsStart")
     End Sub
 
+    ''' <summary>The pixel of the map view at a map point.</summary>
+    Public Function Pixel(ByVal x As Double, ByVal y As Double) As Drawing.Point
+        Dim px, py As Integer
+        App.Document.Map.ScreenDisplay.DisplayTransformation.FromMapPoint(TestData.Pt(x, y), px, py)
+        Return New Drawing.Point(px, py)
+    End Function
+
     Public ReadOnly Property TotalSedText As String
         Get
             Dim box = Control.FromHandle(New IntPtr(CType(Cmd("clsSedBox"), IToolControl).hWnd))

@@ -111,6 +111,17 @@ Public Module TestData
         Return folder
     End Function
 
+    ''' <summary>Standard, with road G whose lower end starts two roads, H1 and H2.</summary>
+    Public Function Branch() As String
+        Dim folder = Standard()
+        Dim ws As IFeatureWorkspace = New ShapefileWorkspaceFactory().OpenFromFile(folder, 0)
+        Dim roads = ws.OpenFeatureClass("roads")
+        Add(roads, Line(305, 385, 305, 345), "grade", 2)
+        Add(roads, Line(305, 345, 255, 325), "grade", 2)
+        Add(roads, Line(305, 345, 305, 295), "grade", 2)
+        Return folder
+    End Function
+
     ''' <summary>A shapefile as saved on disk: each feature's vertices and attributes.</summary>
     Public Function Rows(ByVal folder As String, ByVal name As String) As List(Of NetTopologySuite.Features.Feature)
         Return NetTopologySuite.IO.Esri.Shapefile.ReadAllFeatures(IO.Path.Combine(folder, name & ".shp")).ToList()

@@ -32,6 +32,7 @@ Public Class MainWindow
         Dim menu As New MenuStrip
         menu.Items.Add(file)
         Dim bar As New ToolStrip
+        bar.Items.Add("Select", Nothing, Sub() m_App.SelectFeatures())
         For Each item In app.ToolbarItems
             If TypeOf item Is IMenuDef Then
                 Dim drop As New ToolStripDropDownButton(CType(item, IMenuDef).Caption)
@@ -58,6 +59,7 @@ Public Class MainWindow
         Controls.AddRange({m_Map, side, bar, menu})
         MainMenuStrip = menu
         AddHandler m_Map.MouseDown, Sub(s, e)
+                                        If m_App.CurrentTool Is Nothing AndAlso e.Button = MouseButtons.Left Then m_App.SelectAt(e.X, e.Y)
                                         m_App.MouseDown(ButtonOf(e), e.X, e.Y)
                                         If e.Button = MouseButtons.Right Then m_App.ContextMenu(e.X, e.Y)
                                     End Sub

@@ -209,6 +209,24 @@ Namespace ESRI.ArcGIS.ArcMapUI
             Document.Map.DeleteLayer(layer)
         End Sub
 
+        ''' <summary>The program's Select Features tool: no extension tool is current, and a click selects.</summary>
+        Public Sub SelectFeatures()
+            If _CurrentTool IsNot Nothing Then _CurrentTool.Deactivate()
+            _CurrentTool = Nothing
+        End Sub
+        ''' <summary>A Select Features click: each feature layer selects what lies within 3 pixels of it.</summary>
+        Public Sub SelectAt(ByVal x As Integer, ByVal y As Integer)
+            Dim t = Document.Map.ScreenDisplay.DisplayTransformation
+            Dim p = t.ToMapPoint(x, y)
+            Dim filter As ISpatialFilter = New SpatialFilter
+            filter.Geometry = CType(p, Geometry.ITopologicalOperator).Buffer(t.ToMapPoint(x + 3, y).X - p.X)
+            filter.SpatialRel = esriSpatialRelEnum.esriSpatialRelIntersects
+            For i = 0 To Document.Map.LayerCount - 1
+                If TypeOf Document.Map.Layer(i) Is IFeatureSelection Then CType(Document.Map.Layer(i), IFeatureSelection).SelectFeatures(filter, esriSelectionResultEnum.esriSelectionResultNew, False)
+            Next
+            Document.Map.Refresh()
+        End Sub
+
         Public Function FindExtensionByCLSID(ByVal extensionCLSID As UID) As IExtension Implements Framework.IApplication.FindExtensionByCLSID
             Dim ext As IExtension = Nothing
             m_ExtensionIds.TryGetValue(CStr(extensionCLSID.Value), ext)

@@ -1,5 +1,6 @@
 ' Stand-in for the map program's editor extension (Editor): edit sessions and operations go to the
-' edited workspace's own session (IWorkspaceEdit); the snap environment holds its agents in a list.
+' edited workspace's own session (IWorkspaceEdit), however that session was started; the snap
+' environment holds its agents in a list.
 Imports ESRI.ArcGIS.Geodatabase
 
 Namespace ESRI.ArcGIS.Editor
@@ -21,9 +22,16 @@ Namespace ESRI.ArcGIS.Editor
         Public Sub Shutdown() Implements esriSystem.IExtension.Shutdown
         End Sub
 
+        ''' <summary>The workspace edited: its session is the editor's, however it was started.</summary>
+        Private ReadOnly Property Workspace As IWorkspaceEdit
+            Get
+                If m_Workspace Is Nothing OrElse Not m_Workspace.IsBeingEdited Then m_Workspace = If(DataSourcesFile.ShapefileWorkspaceFactory.Edited(), m_Workspace)
+                Return m_Workspace
+            End Get
+        End Property
         Public ReadOnly Property EditState As esriEditState Implements IEditor.EditState
             Get
-                Return If(m_Workspace IsNot Nothing AndAlso m_Workspace.IsBeingEdited, esriEditState.esriStateEditing, esriEditState.esriStateNotEditing)
+                Return If(Workspace IsNot Nothing AndAlso Workspace.IsBeingEdited, esriEditState.esriStateEditing, esriEditState.esriStateNotEditing)
             End Get
         End Property
         Public Sub StartEditing(ByVal workspace As IWorkspace) Implements IEditor.StartEditing
@@ -31,13 +39,13 @@ Namespace ESRI.ArcGIS.Editor
             m_Workspace.StartEditing(True)
         End Sub
         Public Sub StopEditing(ByVal saveChanges As Boolean) Implements IEditor.StopEditing
-            If m_Workspace IsNot Nothing Then m_Workspace.StopEditing(saveChanges)
+            If Workspace IsNot Nothing Then Workspace.StopEditing(saveChanges)
         End Sub
         Public Sub StartOperation() Implements IEditor.StartOperation
-            m_Workspace.StartEditOperation()
+            Workspace.StartEditOperation()
         End Sub
         Public Sub StopOperation(ByVal menuText As String) Implements IEditor.StopOperation
-            m_Workspace.StopEditOperation()
+            Workspace.StopEditOperation()
         End Sub
 
         Public Sub AddSnapAgent(ByVal snapAgent As ISnapAgent) Implements ISnapEnvironment.AddSnapAgent
