@@ -423,7 +423,9 @@ L0:
 15:             m_iLastRadius = m_iSmoothRadius   'set the last smooth radius
 16:             pSmoothRas = MeanSlopeFnct.SmoothDem(pElevationRaster, m_pApp, m_iSmoothRadius)
                 'the surface must be depressionless
-17:             m_pFilledRas = MeanSlopeFnct.FillAllSinks(pSmoothRas, m_pApp)
+                Dim pSmoothLyr As IRasterLayer = New RasterLayer
+                pSmoothLyr.CreateFromRaster(pSmoothRas)
+17:             m_pFilledRas = MeanSlopeFnct.FillAllSinks(pSmoothLyr, m_pApp)
 18:
             End If
 19:         pInStream = m_pFilledRas

@@ -12,7 +12,7 @@ Public Module TestData
         Return folder
     End Function
 
-    ''' <summary>A new shapefile with the given integer fields, and its .prj in meters.</summary>
+    ''' <summary>A new shapefile with the given integer fields (text fields end in $), and its .prj in meters.</summary>
     Public Function CreateClass(ByVal folder As String, ByVal name As String, ByVal type As esriGeometryType, ByVal ParamArray intFields() As String) As IFeatureClass
         Dim fields As IFieldsEdit = New Fields
         Dim geomDef As IGeometryDefEdit = New GeometryDef
@@ -24,8 +24,8 @@ Public Module TestData
         fields.AddField(shape)
         For Each fieldName In intFields
             Dim f As IFieldEdit = New Field
-            f.Name = fieldName
-            f.Type = esriFieldType.esriFieldTypeInteger
+            f.Name = fieldName.TrimEnd("$"c)
+            f.Type = If(fieldName.EndsWith("$"), esriFieldType.esriFieldTypeString, esriFieldType.esriFieldTypeInteger)
             fields.AddField(f)
         Next
         Dim ws As IFeatureWorkspace = New ShapefileWorkspaceFactory().OpenFromFile(folder, 0)
@@ -101,11 +101,11 @@ Public Module TestData
         WriteDem(folder, "dem", 40, 40, 10, Function(x, y) Height(x, y))
         Dim streams = CreateClass(folder, "streams", esriGeometryType.esriGeometryPolyline)
         Add(streams, Line(200, 0, 200, 400))
-        Dim roads = CreateClass(folder, "roads", esriGeometryType.esriGeometryPolyline, "grade")
-        Add(roads, Line(65, 255, 335, 245), "grade", 3)
-        Add(roads, Line(355, 105, 335, 245), "grade", 5)
-        Add(roads, Parts({105, 345, 105, 305}, {125, 345, 125, 305}), "grade", 7)
-        Add(roads, Line(165, 355, 165, 255 - 10 * 100 / 270), "grade", 9)
+        Dim roads = CreateClass(folder, "roads", esriGeometryType.esriGeometryPolyline, "grade", "width", "surface$")
+        Add(roads, Line(65, 255, 335, 245), "grade", 3, "width", 14, "surface", "P")
+        Add(roads, Line(355, 105, 335, 245), "grade", 5, "width", 10, "surface", "G6")
+        Add(roads, Parts({105, 345, 105, 305}, {125, 345, 125, 305}), "grade", 7, "width", 12, "surface", "DO")
+        Add(roads, Line(165, 355, 165, 255 - 10 * 100 / 270), "grade", 9, "width", 16, "surface", "N")
         Dim culverts = CreateClass(folder, "culverts", esriGeometryType.esriGeometryPoint)
         Add(culverts, Pt(280, 245))
         Return folder

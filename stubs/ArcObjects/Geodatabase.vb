@@ -168,6 +168,16 @@ Namespace ESRI.ArcGIS.Geodatabase
             End Using
         End Sub
 
+        ''' <summary>After a session is saved the OIDs run 0 to n-1, as the written shapefile numbers them.</summary>
+        Friend Sub Renumber()
+            Dim rows As New SortedDictionary(Of Integer, Object())
+            For Each r In m_Rows.Values
+                Dim copy = CType(r.Clone(), Object())
+                copy(0) = rows.Count
+                rows.Add(rows.Count, copy)
+            Next
+            m_Rows = rows : m_NextOid = rows.Count
+        End Sub
         Friend Function State() As Object
             Return New Object() {m_Fields.Items.ToList(), New SortedDictionary(Of Integer, Object())(m_Rows), m_NextOid}
         End Function
@@ -550,7 +560,12 @@ Namespace ESRI.ArcGIS.DataSourcesFile
         Public Sub StopEditing(ByVal saveEdits As Boolean) Implements IWorkspaceEdit.StopEditing
             If m_Session Is Nothing Then Return
             For Each kv In m_Session
-                If saveEdits Then kv.Key.Save() Else kv.Key.Restore(kv.Value)
+                If saveEdits Then
+                    kv.Key.Save()
+                    kv.Key.Renumber()
+                Else
+                    kv.Key.Restore(kv.Value)
+                End If
             Next
             m_Session = Nothing : m_Operation = Nothing : m_Undo.Clear()
         End Sub
