@@ -318,6 +318,7 @@ ErrorHandler:
                 pRoad2 = m_pFeatures(e2).Shape
                 m_pFeatures(e1).Shape = MergePolylines(pRoad1, pRoad2)
                 m_pFeatures(e1).Store()
+                m_pFeatures(e2).Delete()
                 ' Clearing the slot makes any later pair that includes it fail the check above.
                 m_pFeatures(e2) = Nothing
 

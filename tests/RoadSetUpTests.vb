@@ -2,7 +2,7 @@ Imports ESRI.ArcGIS.Geodatabase
 
 ''' <summary>Issue 3: Road SetUp.</summary>
 Public Class RoadSetUpTests
-    Private Shared Sub SetUpRoads(ByVal host As Host, ByVal createNew As Boolean, Optional ByVal override As Boolean = True)
+    Friend Shared Sub SetUpRoads(ByVal host As Host, ByVal createNew As Boolean, Optional ByVal override As Boolean = True)
         Ui.Expect("frmGradeName", Sub(f)
                                       If createNew Then
                                           Ui.Find(Of RadioButton)(f, "optCreate").Checked = True
