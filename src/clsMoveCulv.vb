@@ -584,7 +584,7 @@ ERR_MOUSEMOVE:
               pSumGeomBag.AddGeometry(pSegments(0).Shape)
               pSumGeomBag.AddGeometry(pSegments(1).Shape)
 456:           pTopoOp.ConstructUnion(pSumGeomBag)
-457:
+457:           pSegments(0).Shape = pTopoOp
 
               'modify the length
 459:           pSegments(0).Value(lLengthx) = pSegments(1).Value(lLengthx)
@@ -596,12 +596,12 @@ ERR_MOUSEMOVE:
               ' every change.
               m_pRefresh.Add(pSegments(0))
 
-              'recalc the sed prod and sed values in the culvert
-467:           RecalcSed(pSegments(0).Value(lCulvx), lCulSedx, lSedProdx, lDelPotx, m_pRefresh)
               'delete the redundant road segment
 469:           pSegments(1).Delete()
               'and the culvert
 470:           pOldCulv.Delete()
+              'recalc the sed prod and sed values in the culvert
+467:           RecalcSed(pSegments(0).Value(lCulvx), lCulSedx, lSedProdx, lDelPotx, m_pRefresh)
 
               'set the strings to nothing
 473:           pSegments(0) = Nothing

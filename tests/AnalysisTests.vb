@@ -25,7 +25,7 @@ Public Class AnalysisTests
         Assert.StartsWith("Failed in License Checking", licence.Single())
     End Sub
 
-    Private Shared Function Cell(ByVal host As Host, ByVal layer As String, ByVal x As Double, ByVal y As Double) As Double
+    Friend Shared Function Cell(ByVal host As Host, ByVal layer As String, ByVal x As Double, ByVal y As Double) As Double
         Dim found = CType(host.Layer(layer), ESRI.ArcGIS.Carto.IIdentify).Identify(TestData.Pt(x, y))
         Return CDbl(CType(found.Element(0), ESRI.ArcGIS.Carto.IRasterIdentifyObj).Name)
     End Function

@@ -122,6 +122,16 @@ Public Module TestData
         Return folder
     End Function
 
+    ''' <summary>Standard, with road G running on into road H at the node (305, 345).</summary>
+    Public Function Chain() As String
+        Dim folder = Standard()
+        Dim ws As IFeatureWorkspace = New ShapefileWorkspaceFactory().OpenFromFile(folder, 0)
+        Dim roads = ws.OpenFeatureClass("roads")
+        Add(roads, Line(305, 385, 305, 345), "grade", 2, "width", 12)
+        Add(roads, Line(305, 345, 265, 365), "grade", 2, "width", 12)
+        Return folder
+    End Function
+
     ''' <summary>A shapefile as saved on disk: each feature's vertices and attributes.</summary>
     Public Function Rows(ByVal folder As String, ByVal name As String) As List(Of NetTopologySuite.Features.Feature)
         Return NetTopologySuite.IO.Esri.Shapefile.ReadAllFeatures(IO.Path.Combine(folder, name & ".shp")).ToList()

@@ -8,6 +8,7 @@ Namespace ESRI.ArcGIS.Editor
     Public Class Editor
         Implements esriSystem.IExtension, IEditor, ISnapEnvironment
         Private m_Workspace As IWorkspaceEdit
+        Private m_App As Framework.IApplication
         Public ReadOnly Property SnapAgents As New List(Of ISnapAgent)
         Public Property SnapTolerance As Double Implements ISnapEnvironment.SnapTolerance
         Public Property SnapToleranceUnits As esriSnapToleranceUnits Implements ISnapEnvironment.SnapToleranceUnits
@@ -18,14 +19,20 @@ Namespace ESRI.ArcGIS.Editor
             End Get
         End Property
         Public Sub Startup(ByRef initializationData As Object) Implements esriSystem.IExtension.Startup
+            m_App = initializationData
         End Sub
         Public Sub Shutdown() Implements esriSystem.IExtension.Shutdown
         End Sub
 
-        ''' <summary>The workspace edited: its session is the editor's, however it was started.</summary>
+        ''' <summary>The workspace edited: a map layer's workspace whose session runs is the editor's, however it was started.</summary>
         Private ReadOnly Property Workspace As IWorkspaceEdit
             Get
-                If m_Workspace Is Nothing OrElse Not m_Workspace.IsBeingEdited Then m_Workspace = If(DataSourcesFile.ShapefileWorkspaceFactory.Edited(), m_Workspace)
+                Dim map = m_App.Document.FocusMap
+                For i = 0 To map.LayerCount - 1
+                    If Not TypeOf map.Layer(i) Is Carto.IFeatureLayer Then Continue For
+                    Dim ws As IWorkspaceEdit = CType(CType(map.Layer(i), Carto.IFeatureLayer).FeatureClass, IDataset).Workspace
+                    If ws.IsBeingEdited Then m_Workspace = ws
+                Next
                 Return m_Workspace
             End Get
         End Property

@@ -476,12 +476,6 @@ Namespace ESRI.ArcGIS.DataSourcesFile
                 Return s_Open(p)
             End SyncLock
         End Function
-        ''' <summary>The open workspace whose edit session is running, if any: the one the editor edits.</summary>
-        Friend Shared Function Edited() As IWorkspaceEdit
-            SyncLock s_Open
-                Return s_Open.Values.FirstOrDefault(Function(w) w.IsBeingEdited)
-            End SyncLock
-        End Function
     End Class
 
     ''' <summary>A folder of shapefiles and its edit session: changes outside a session are written at once.</summary>

@@ -1,0 +1,115 @@
+Imports NetTopologySuite.Features
+
+''' <summary>Issue 6: the culvert tools, driven by mouse events on the analysed Standard folder.</summary>
+Public Class CulvertToolTests
+    Private m_Folder As String = TestData.Standard()
+    Private m_Host As Host
+
+    Public Sub New()
+        m_Host = FlowSetUpTests.SetUpFlow(m_Folder)
+        AnalysisTests.Analyze(m_Host)
+    End Sub
+
+    Private Sub Refused(ByVal tool As String, ByVal x As Double, ByVal y As Double, ByVal message As String)
+        Dim messages As New List(Of String)
+        Dim before = {Roads.Count, Culverts.Count}
+        Ui.ExpectMessage(messages)
+        Use(tool, x, y)
+        Assert.Equal(message, messages.Single())
+        Assert.Equal(before, {Roads.Count, Culverts.Count})
+    End Sub
+
+    ''' <summary>Moves to the map point (the marker snaps), presses there, drags to the second point if given, releases.</summary>
+    Private Sub Use(ByVal tool As String, ByVal x As Double, ByVal y As Double, Optional ByVal toX As Double = Double.NaN, Optional ByVal toY As Double = Double.NaN)
+        m_Host.App.Click(m_Host.Cmd(tool))
+        Dim p = m_Host.Pixel(x, y)
+        m_Host.App.MouseMove(0, p.X, p.Y)
+        m_Host.App.MouseDown(1, p.X, p.Y)
+        If Not Double.IsNaN(toX) Then
+            p = m_Host.Pixel(toX, toY)
+            m_Host.App.MouseMove(1, p.X, p.Y)
+        End If
+        m_Host.App.MouseUp(1, p.X, p.Y)
+        Ui.AssertAllShown()
+        Ui.AssertNoError()
+    End Sub
+
+    Private ReadOnly Property Roads As List(Of Feature)
+        Get
+            Return TestData.Rows(m_Folder, "roads")
+        End Get
+    End Property
+    Private ReadOnly Property Culverts As List(Of Feature)
+        Get
+            Return TestData.Rows(m_Folder, "culverts")
+        End Get
+    End Property
+    Private Function Culvert(ByVal x As Double, ByVal y As Double) As IAttributesTable
+        Return Culverts.Single(Function(c) c.Geometry.Distance(New NetTopologySuite.Geometries.Point(x, y)) < 0.5).Attributes
+    End Function
+    Private Function Total() As Double
+        Return Culverts.Sum(Function(c) CDbl(c.Attributes("SED")))
+    End Function
+    ''' <summary>SED of every culvert is its DELPOT times the SEDPROD of its roads, and the box shows the sum.</summary>
+    Private Sub AssertConsistent()
+        Dim roads = Me.Roads
+        For Each c In Culverts
+            Dim sedProd = roads.Where(Function(r) r.Attributes("CULV").Equals(c.Attributes("RSAID"))).Sum(Function(r) CDbl(r.Attributes("SEDPROD")))
+            Assert.Equal(CDbl(c.Attributes("DELPOT")) * sedProd, CDbl(c.Attributes("SED")), 9)
+        Next
+        Assert.Equal(Math.Round(Total(), 3).ToString(), m_Host.TotalSedText)
+    End Sub
+
+    <Fact> Public Sub CreateThenRemoveACulvertOnARoad()
+        Dim roadsBefore = Roads.Count, totalBefore = Total(), outletBefore = CDbl(Culvert(165, 251.3)("SED"))
+        Use("clsCrtCulv", 165, 305)
+        Assert.Equal(roadsBefore + 1, Roads.Count)
+        Dim added = Culvert(165, 305)
+        Dim upper = Roads.Single(Function(r) r.Geometry.Coordinates(0).Y = 355)
+        Assert.Equal(added("RSAID"), upper.Attributes("CULV"))
+        Dim dist = AnalysisTests.Cell(m_Host, "dtst", 165, 305)
+        Assert.Equal(Math.Max(0, 1.0362 * Math.Exp(-100 * dist / (32.88 * 100)) - 0.0555), CDbl(added("DELPOT")), 9)
+        Assert.True(CDbl(Culvert(165, 251.3)("SED")) < outletBefore)
+        AssertConsistent()
+        Use("clsRmvCulv", 165, 305)
+        Assert.Equal(roadsBefore, Roads.Count)
+        Assert.Equal(totalBefore, Total(), 9)
+        AssertConsistent()
+    End Sub
+
+    ''' <summary>From between A's lower pieces down the road network onto road B.</summary>
+    <Fact> Public Sub MoveACulvertAlongTheRoads()
+        Dim lengthBefore = Roads.Sum(Function(r) r.Geometry.Length), count = Culverts.Count
+        Use("clsMoveCulv", 280.08, 247.03, 345, 175)
+        Assert.Equal(count, Culverts.Count)
+        Culvert(345, 175)
+        Assert.DoesNotContain(Roads, Function(r) {r.Geometry.Coordinates.First(), r.Geometry.Coordinates.Last()}.Any(Function(c) Math.Abs(c.X - 280.08) < 0.01))
+        Assert.Equal(lengthBefore, Roads.Sum(Function(r) r.Geometry.Length), 6)
+        AssertConsistent()
+    End Sub
+
+    <Fact> Public Sub RefusalsOfCreateAndRemove()
+        Refused("clsRmvCulv", 200, 250, "debug mesage: cannot remove this culvert")
+        ' Beyond a road's end the marker snaps onto the end itself.
+        Refused("clsCrtCulv", 165, 362, "debug message: can't add there")
+        Refused("clsCrtCulv", 357, 91, "debug message: can't add on top of another culvert")
+    End Sub
+
+    ''' <summary>Where road G runs on into H (TestData.Chain) a culvert takes the existing node; removing it reconnects them.</summary>
+    <Fact> Public Sub CreateAtAJunctionThenRemoveReconnects()
+        m_Folder = TestData.Chain()
+        m_Host = FlowSetUpTests.SetUpFlow(m_Folder)
+        AnalysisTests.Analyze(m_Host)
+        Dim roadsBefore = Roads.Count, totalBefore = Total()
+        ' South of the node both roads' nearest point is the node itself.
+        Use("clsCrtCulv", 305, 338)
+        Assert.Equal(roadsBefore, Roads.Count)
+        Assert.Equal(2L, CLng(Culvert(305, 345)("REMCD")))
+        Dim g = Roads.Single(Function(r) r.Geometry.Coordinates(0).Y = 385).Attributes
+        Assert.Equal(Culvert(305, 345)("RSAID"), g("CULV"))
+        AssertConsistent()
+        Use("clsRmvCulv", 305, 345)
+        Assert.Equal(totalBefore, Total(), 9)
+        AssertConsistent()
+    End Sub
+End Class
