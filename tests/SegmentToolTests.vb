@@ -2,13 +2,11 @@ Imports ESRI.ArcGIS.Geodatabase
 
 ''' <summary>Issue 7: the segment tools, run through the host after Road SetUp.</summary>
 Public Class SegmentToolTests
-    Private ReadOnly m_Folder As String = TestData.Standard()
+    ''' <summary>The standard folder and a road F with a middle vertex, set up keeping the grades (A 3, B 5, D 7, E 9, F 2).</summary>
+    Private ReadOnly m_Folder As String = TestData.WithRoads({380, 45, 300, 45, 230, 45})
     Private ReadOnly m_Host As Host
 
-    ''' <summary>The standard folder and a road F with a middle vertex, set up keeping the grades (A 3, B 5, D 7, E 9, F 2).</summary>
     Public Sub New()
-        Dim ws As IFeatureWorkspace = New ESRI.ArcGIS.DataSourcesFile.ShapefileWorkspaceFactory().OpenFromFile(m_Folder, 0)
-        TestData.Add(ws.OpenFeatureClass("roads"), TestData.Line(380, 45, 300, 45, 230, 45), "grade", 2)
         m_Host = New Host(m_Folder)
         m_Host.Start()
         RoadSetUpTests.SetUpRoads(m_Host, createNew:=False, override:=False)
@@ -16,11 +14,10 @@ Public Class SegmentToolTests
 
     ''' <summary>Moves the pointer to the map point, then presses and releases the button.</summary>
     Private Sub Mouse(ByVal x As Double, ByVal y As Double, Optional ByVal button As Integer = 1)
-        Dim px, py As Integer
-        m_Host.App.Document.Map.ScreenDisplay.DisplayTransformation.FromMapPoint(TestData.Pt(x, y), px, py)
-        m_Host.App.MouseMove(0, px, py)
-        m_Host.App.MouseDown(button, px, py)
-        m_Host.App.MouseUp(button, px, py)
+        Dim p = m_Host.Pixel(x, y)
+        m_Host.App.MouseMove(0, p.X, p.Y)
+        m_Host.App.MouseDown(button, p.X, p.Y)
+        m_Host.App.MouseUp(button, p.X, p.Y)
         Ui.AssertAllShown()
     End Sub
 

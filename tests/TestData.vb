@@ -111,25 +111,25 @@ Public Module TestData
         Return folder
     End Function
 
-    ''' <summary>Standard, with road G whose lower end starts two roads, H1 and H2.</summary>
-    Public Function Branch() As String
+    ''' <summary>Standard with more roads (grade 2, width 12), each given by its x, y pairs.</summary>
+    Public Function WithRoads(ByVal ParamArray lines()() As Double) As String
         Dim folder = Standard()
         Dim ws As IFeatureWorkspace = New ShapefileWorkspaceFactory().OpenFromFile(folder, 0)
         Dim roads = ws.OpenFeatureClass("roads")
-        Add(roads, Line(305, 385, 305, 345), "grade", 2)
-        Add(roads, Line(305, 345, 255, 325), "grade", 2)
-        Add(roads, Line(305, 345, 305, 295), "grade", 2)
+        For Each xy In lines
+            Add(roads, Line(xy), "grade", 2, "width", 12)
+        Next
         Return folder
     End Function
 
-    ''' <summary>Standard, with road G running on into road H at the node (305, 345).</summary>
+    ''' <summary>Road G whose lower end (305, 345) starts two roads, H1 and H2.</summary>
+    Public Function Branch() As String
+        Return WithRoads({305, 385, 305, 345}, {305, 345, 255, 325}, {305, 345, 305, 295})
+    End Function
+
+    ''' <summary>Road G running on into road H at the node (305, 345).</summary>
     Public Function Chain() As String
-        Dim folder = Standard()
-        Dim ws As IFeatureWorkspace = New ShapefileWorkspaceFactory().OpenFromFile(folder, 0)
-        Dim roads = ws.OpenFeatureClass("roads")
-        Add(roads, Line(305, 385, 305, 345), "grade", 2, "width", 12)
-        Add(roads, Line(305, 345, 265, 365), "grade", 2, "width", 12)
-        Return folder
+        Return WithRoads({305, 385, 305, 345}, {305, 345, 265, 365})
     End Function
 
     ''' <summary>A shapefile as saved on disk: each feature's vertices and attributes.</summary>
