@@ -127,7 +127,6 @@ Namespace ESRI.ArcGIS.Display
     End Interface
     Public Interface ISimpleMarkerSymbol
         Inherits IMarkerSymbol
-        Property Style As esriSimpleMarkerStyle
     End Interface
     Public Interface IArrowMarkerSymbol
         Inherits IMarkerSymbol
@@ -167,7 +166,6 @@ Namespace ESRI.ArcGIS.Editor
         ReadOnly Property EditState As esriEditState
         Sub StartEditing(ByVal workspace As IWorkspace)
         Sub StopEditing(ByVal saveChanges As Boolean)
-        Sub StartOperation()
         Sub StopOperation(ByVal menuText As String)
     End Interface
     Public Interface ISnapAgent
@@ -274,7 +272,6 @@ Namespace ESRI.ArcGIS.Catalog
         Function [Next]() As IGxObject
     End Interface
     Public Interface IGxObjectFilter
-        Function CanDisplayObject(ByVal obj As IGxObject) As Boolean
     End Interface
 End Namespace
 Namespace ESRI.ArcGIS.CatalogUI

@@ -64,9 +64,6 @@ Namespace ESRI.ArcGIS.Catalog
         Protected Sub New(ByVal extension As String)
             Me.Extension = extension
         End Sub
-        Public Function CanDisplayObject(ByVal obj As IGxObject) As Boolean Implements IGxObjectFilter.CanDisplayObject
-            Return obj.FullName.EndsWith(Extension, StringComparison.OrdinalIgnoreCase)
-        End Function
     End Class
     Public Class GxFilterFeatureClasses
         Inherits GxFileFilter

@@ -92,7 +92,6 @@ Namespace ESRI.ArcGIS.Display
     Public Class SimpleMarkerSymbol
         Inherits MarkerSymbolBase
         Implements ISimpleMarkerSymbol
-        Public Property Style As esriSimpleMarkerStyle Implements ISimpleMarkerSymbol.Style
     End Class
     Public Class ArrowMarkerSymbol
         Inherits MarkerSymbolBase

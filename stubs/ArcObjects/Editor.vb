@@ -48,9 +48,6 @@ Namespace ESRI.ArcGIS.Editor
         Public Sub StopEditing(ByVal saveChanges As Boolean) Implements IEditor.StopEditing
             If Workspace IsNot Nothing Then Workspace.StopEditing(saveChanges)
         End Sub
-        Public Sub StartOperation() Implements IEditor.StartOperation
-            Workspace.StartEditOperation()
-        End Sub
         Public Sub StopOperation(ByVal menuText As String) Implements IEditor.StopOperation
             Workspace.StopEditOperation()
         End Sub

@@ -16,7 +16,6 @@ Namespace ESRI.ArcGIS.Geodatabase
     Public Class QueryFilter
         Implements IQueryFilter
         Public Property WhereClause As String Implements IQueryFilter.WhereClause
-        Public Property SubFields As String = "*" Implements IQueryFilter.SubFields
     End Class
     Public Class QueryFilterClass : Inherits QueryFilter : End Class
     Public Class SpatialFilter
@@ -274,11 +273,6 @@ Namespace ESRI.ArcGIS.Geodatabase
                 Return Env(e)
             End Get
         End Property
-        Public ReadOnly Property FeatureCount(ByVal queryFilter As IQueryFilter) As Integer Implements IFeatureClass.FeatureCount
-            Get
-                Return Query(queryFilter).Count
-            End Get
-        End Property
         ''' <summary>Adds a copy of the field; every row reads the unset value in it.</summary>
         Public Sub AddField(ByVal field As IField) Implements IFeatureClass.AddField
             If FindField(field.Name) >= 0 Then Throw New ArgumentException("Field already exists: " & field.Name)
@@ -308,10 +302,6 @@ Namespace ESRI.ArcGIS.Geodatabase
                        m_NextOid += 1
                    End Sub)
             Return New ShapefileFeature(Me, r)
-        End Function
-        Public Function GetFeature(ByVal oid As Integer) As IFeature Implements IFeatureClass.GetFeature
-            If Not m_Rows.ContainsKey(oid) Then Throw New ArgumentException("No feature with OID " & oid)
-            Return New ShapefileFeature(Me, m_Rows(oid))
         End Function
         Public Function Search(ByVal filter As IQueryFilter, ByVal recycling As Boolean) As IFeatureCursor Implements IFeatureClass.Search
             Return Cursor(filter)
@@ -344,11 +334,6 @@ Namespace ESRI.ArcGIS.Geodatabase
         Friend Sub New(ByVal cls As ShapefileFeatureClass, ByVal row As Object())
             m_Class = cls : m_Vals = CType(row.Clone(), Object())
         End Sub
-        Public ReadOnly Property [Class] As IFeatureClass Implements IFeature.Class
-            Get
-                Return m_Class
-            End Get
-        End Property
         Public ReadOnly Property OID As Integer Implements IFeature.OID
             Get
                 Return m_Vals(0)
@@ -457,9 +442,6 @@ Namespace ESRI.ArcGIS.Geodatabase
             m_Pos += 1
             Return New DatasetName(m_Names) With {.m_Pos = m_Pos}
         End Function
-        Public Sub Reset() Implements IEnumDatasetName.Reset
-            m_Pos = -1
-        End Sub
     End Class
 End Namespace
 
@@ -568,11 +550,6 @@ Namespace ESRI.ArcGIS.DataSourcesFile
         End Sub
         Public Sub StopEditOperation() Implements IWorkspaceEdit.StopEditOperation
             If m_Operation IsNot Nothing Then m_Undo.Push(m_Operation)
-            m_Operation = Nothing
-        End Sub
-        Public Sub AbortEditOperation() Implements IWorkspaceEdit.AbortEditOperation
-            If m_Operation Is Nothing Then Return
-            Undo(m_Operation)
             m_Operation = Nothing
         End Sub
         Public Sub UndoEditOperation() Implements IWorkspaceEdit.UndoEditOperation

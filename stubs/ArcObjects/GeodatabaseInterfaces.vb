@@ -88,7 +88,6 @@ Namespace ESRI.ArcGIS.Geodatabase
         Property Shape As IGeometry
         ReadOnly Property ShapeCopy As IGeometry
         ReadOnly Property Extent As IEnvelope
-        ReadOnly Property [Class] As IFeatureClass
     End Interface
     Public Interface ICursor
         Function NextRow() As IRow
@@ -98,7 +97,6 @@ Namespace ESRI.ArcGIS.Geodatabase
     End Interface
     Public Interface IQueryFilter
         Property WhereClause As String
-        Property SubFields As String
     End Interface
     Public Interface ISpatialFilter
         Inherits IQueryFilter
@@ -115,7 +113,6 @@ Namespace ESRI.ArcGIS.Geodatabase
     End Interface
     Public Interface IEnumDatasetName
         Function [Next]() As IDatasetName
-        Sub Reset()
     End Interface
     Public Interface IDataset
         ReadOnly Property Name As String
@@ -143,12 +140,10 @@ Namespace ESRI.ArcGIS.Geodatabase
         ReadOnly Property ShapeType As esriGeometryType
         ReadOnly Property ShapeFieldName As String
         ReadOnly Property AliasName As String
-        ReadOnly Property FeatureCount(ByVal queryFilter As IQueryFilter) As Integer
         Function FindField(ByVal name As String) As Integer
         Sub AddField(ByVal field As IField)
         Sub DeleteField(ByVal field As IField)
         Function CreateFeature() As IFeature
-        Function GetFeature(ByVal oid As Integer) As IFeature
         Function Search(ByVal filter As IQueryFilter, ByVal recycling As Boolean) As IFeatureCursor
         Function [Select](ByVal filter As IQueryFilter, ByVal selType As esriSelectionType, ByVal selOption As esriSelectionOption, ByVal selectionContainer As IWorkspace) As ISelectionSet
     End Interface
@@ -162,7 +157,6 @@ Namespace ESRI.ArcGIS.Geodatabase
         Sub StopEditing(ByVal saveEdits As Boolean)
         Sub StartEditOperation()
         Sub StopEditOperation()
-        Sub AbortEditOperation()
         Sub UndoEditOperation()
     End Interface
     Public Interface IWorkspaceFactory
@@ -171,7 +165,6 @@ Namespace ESRI.ArcGIS.Geodatabase
     Public Interface IRaster
     End Interface
     Public Interface IRasterDataset
-        Function CreateDefaultRaster() As IRaster
     End Interface
     Public Interface IInvalidArea
         Property Display As Display.IDisplay

@@ -144,9 +144,6 @@ Namespace ESRI.ArcGIS.Geometry
         Public Function Within(ByVal other As IGeometry) As Boolean Implements IRelationalOperator.Within
             Return Relate(Nts, GeoOps.Nts(other), Geodatabase.esriSpatialRelEnum.esriSpatialRelWithin)
         End Function
-        Public Function Touches(ByVal other As IGeometry) As Boolean Implements IRelationalOperator.Touches
-            Return Relate(Nts, GeoOps.Nts(other), Geodatabase.esriSpatialRelEnum.esriSpatialRelTouches)
-        End Function
         Public Overloads Function Equals(ByVal other As IGeometry) As Boolean Implements IRelationalOperator.Equals
             Return other IsNot Nothing AndAlso Nts.EqualsTopologically(GeoOps.Nts(other))
         End Function

@@ -89,7 +89,6 @@ Namespace ESRI.ArcGIS.Geometry
     End Interface
     Public Interface IRelationalOperator
         Function Within(ByVal other As IGeometry) As Boolean
-        Function Touches(ByVal other As IGeometry) As Boolean
         Function Equals(ByVal other As IGeometry) As Boolean
     End Interface
 End Namespace

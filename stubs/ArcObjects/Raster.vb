@@ -38,9 +38,6 @@ Namespace ESRI.ArcGIS.DataSourcesRaster
                 Return MakePoint(CellSize, CellSize)
             End Get
         End Property
-        Public Function CreateDefaultRaster() As IRaster Implements IRasterDataset.CreateDefaultRaster
-            Return Me
-        End Function
 
         Friend Shared Function MakePoint(x As Double, y As Double) As IPoint
             Dim p As IPoint = New Geometry.Point
