@@ -31,7 +31,7 @@ Public Class AnalysisTests
     End Function
 
     ''' <summary>Each culvert's SED is its DELPOT times the SEDPROD of the roads draining to it; the box shows the sum.</summary>
-    Private Shared Sub AssertCulvertSums(ByVal host As Host, ByVal folder As String)
+    Friend Shared Sub AssertCulvertSums(ByVal host As Host, ByVal folder As String)
         Dim roads = TestData.Rows(folder, "roads")
         Dim culverts = TestData.Rows(folder, "culverts")
         For Each c In culverts

@@ -50,15 +50,6 @@ Public Class CulvertToolTests
     Private Function Total() As Double
         Return Culverts.Sum(Function(c) CDbl(c.Attributes("SED")))
     End Function
-    ''' <summary>SED of every culvert is its DELPOT times the SEDPROD of its roads, and the box shows the sum.</summary>
-    Private Sub AssertConsistent()
-        Dim roads = Me.Roads
-        For Each c In Culverts
-            Dim sedProd = roads.Where(Function(r) r.Attributes("CULV").Equals(c.Attributes("RSAID"))).Sum(Function(r) CDbl(r.Attributes("SEDPROD")))
-            Assert.Equal(CDbl(c.Attributes("DELPOT")) * sedProd, CDbl(c.Attributes("SED")), 9)
-        Next
-        Assert.Equal(Math.Round(Total(), 3).ToString(), m_Host.TotalSedText)
-    End Sub
 
     <Fact> Public Sub CreateThenRemoveACulvertOnARoad()
         Dim roadsBefore = Roads.Count, totalBefore = Total(), outletBefore = CDbl(Culvert(165, 251.3)("SED"))
@@ -70,11 +61,11 @@ Public Class CulvertToolTests
         Dim dist = AnalysisTests.Cell(m_Host, "dtst", 165, 305)
         Assert.Equal(Math.Max(0, 1.0362 * Math.Exp(-100 * dist / (32.88 * 100)) - 0.0555), CDbl(added("DELPOT")), 9)
         Assert.True(CDbl(Culvert(165, 251.3)("SED")) < outletBefore)
-        AssertConsistent()
+        AnalysisTests.AssertCulvertSums(m_Host, m_Folder)
         Use("clsRmvCulv", 165, 305)
         Assert.Equal(roadsBefore, Roads.Count)
         Assert.Equal(totalBefore, Total(), 9)
-        AssertConsistent()
+        AnalysisTests.AssertCulvertSums(m_Host, m_Folder)
     End Sub
 
     ''' <summary>From between A's lower pieces down the road network onto road B.</summary>
@@ -85,7 +76,7 @@ Public Class CulvertToolTests
         Culvert(345, 175)
         Assert.DoesNotContain(Roads, Function(r) {r.Geometry.Coordinates.First(), r.Geometry.Coordinates.Last()}.Any(Function(c) Math.Abs(c.X - 280.08) < 0.01))
         Assert.Equal(lengthBefore, Roads.Sum(Function(r) r.Geometry.Length), 6)
-        AssertConsistent()
+        AnalysisTests.AssertCulvertSums(m_Host, m_Folder)
     End Sub
 
     <Fact> Public Sub RefusalsOfCreateAndRemove()
@@ -107,9 +98,9 @@ Public Class CulvertToolTests
         Assert.Equal(2L, CLng(Culvert(305, 345)("REMCD")))
         Dim g = Roads.Single(Function(r) r.Geometry.Coordinates(0).Y = 385).Attributes
         Assert.Equal(Culvert(305, 345)("RSAID"), g("CULV"))
-        AssertConsistent()
+        AnalysisTests.AssertCulvertSums(m_Host, m_Folder)
         Use("clsRmvCulv", 305, 345)
         Assert.Equal(totalBefore, Total(), 9)
-        AssertConsistent()
+        AnalysisTests.AssertCulvertSums(m_Host, m_Folder)
     End Sub
 End Class

@@ -6,10 +6,8 @@ Imports RoadSedimentAnalyst
 ''' <summary>The stand-in application opened on a test folder, as the host opens it.</summary>
 Public Class Host
     Public ReadOnly App As MxApplication
-    Public ReadOnly Folder As String
 
     Public Sub New(ByVal folder As String)
-        Me.Folder = folder
         App = New MxApplication(GetType(clsExt).Assembly)
         App.Open(folder)
     End Sub
@@ -36,10 +34,10 @@ Public Class Host
         Return Enumerable.Range(0, map.LayerCount).Select(Function(i) map.Layer(i)).Single(Function(l) l.Name = name)
     End Function
 
-    ''' <summary>Start with the four layers assigned in the dialog's order.</summary>
-    Public Sub Start(Optional ByVal roads As String = "roads", Optional ByVal streams As String = "streams", Optional ByVal culverts As String = "culverts", Optional ByVal dem As String = "dem")
+    ''' <summary>Start with roads, streams, culverts and dem assigned in the dialog's order.</summary>
+    Public Sub Start()
         Ui.Expect("frmSetData", Sub(f)
-                                    For Each name In {roads, streams, culverts, dem}
+                                    For Each name In {"roads", "streams", "culverts", "dem"}
                                         Dim list = Ui.Find(Of ListBox)(f, "lsbAvailable")
                                         list.SelectedIndex = list.Items.IndexOf(name)
                                         Ui.Press(f, "btnAdd")
