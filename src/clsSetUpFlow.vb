@@ -272,7 +272,7 @@ ErrorHandler:
 
 
 24:
-        m_pWksEdit.StartEditing(False) ' turn edit session ON WITHOUT TRANSACTION WORKING
+        If m_pWksEdit.IsBeingEdited = False Then m_pWksEdit.StartEditing(False) ' turn edit session ON WITHOUT TRANSACTION WORKING
 25:
         CanContinue = SetStreamCross() 'calls SplitRoadAtPoint, SplitRoadWithStream, MakeFakeBreak
 26:

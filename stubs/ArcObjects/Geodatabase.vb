@@ -530,7 +530,8 @@ Namespace ESRI.ArcGIS.DataSourcesFile
             End Get
         End Property
         Public Sub StartEditing(ByVal withUndoRedo As Boolean) Implements IWorkspaceEdit.StartEditing
-            If m_Session Is Nothing Then m_Session = New Dictionary(Of ShapefileFeatureClass, Object)
+            If m_Session IsNot Nothing Then Throw New InvalidOperationException("The workspace is already being edited")
+            m_Session = New Dictionary(Of ShapefileFeatureClass, Object)
         End Sub
         ''' <summary>Writes every class changed in the session, or puts them back as they were.</summary>
         Public Sub StopEditing(ByVal saveEdits As Boolean) Implements IWorkspaceEdit.StopEditing
@@ -546,6 +547,7 @@ Namespace ESRI.ArcGIS.DataSourcesFile
             m_Session = Nothing : m_Operation = Nothing : m_Undo.Clear()
         End Sub
         Public Sub StartEditOperation() Implements IWorkspaceEdit.StartEditOperation
+            If m_Operation IsNot Nothing Then Throw New InvalidOperationException("An edit operation is already open")
             m_Operation = New Dictionary(Of ShapefileFeatureClass, Object)
         End Sub
         Public Sub StopEditOperation() Implements IWorkspaceEdit.StopEditOperation
