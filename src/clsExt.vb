@@ -395,21 +395,22 @@ Public Class clsExt
             wasFound = False
 
             ' Each stored layer name is matched against the layers of the current document, and a
-            ' name not found there leaves wasFound False.
+            ' needed name not found there leaves wasFound False. As in ItemDeleted, the
+            ' distance-to-streams layer is needed once analyzed and the stream layer until topology.
             layerName = Stream.Read
             wasFound = Util.ExistsLayer(layerName, m_pRoadLayer, pMxDoc)
 
             layerName = Stream.Read
-            wasFound = Util.ExistsLayer(layerName, m_pCulvLayer, pMxDoc)
+            wasFound = Util.ExistsLayer(layerName, m_pCulvLayer, pMxDoc) And wasFound
 
             layerName = Stream.Read
-            wasFound = Util.ExistsLayer(layerName, m_pDTSLayer, pMxDoc)
+            wasFound = (Util.ExistsLayer(layerName, m_pDTSLayer, pMxDoc) Or Not m_bIsAnalyzed) And wasFound
 
             layerName = Stream.Read
-            wasFound = Util.ExistsLayer(layerName, m_pStreamLayer, pMxDoc)
+            wasFound = (Util.ExistsLayer(layerName, m_pStreamLayer, pMxDoc) Or m_bHasTopology) And wasFound
 
             layerName = Stream.Read
-            wasFound = Util.ExistsLayer(layerName, m_pDEMLayer, pMxDoc)
+            wasFound = Util.ExistsLayer(layerName, m_pDEMLayer, pMxDoc) And wasFound
 
             ' A layer that could not be found marks the extension as not started.
             m_bStarted = wasFound

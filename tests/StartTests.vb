@@ -95,6 +95,19 @@ Public Class StartTests
         Assert.True(reopened.Cmd("clsSetUpRoad").Enabled)
     End Sub
 
+    <Theory, InlineData("roads"), InlineData("culverts")>
+    Public Sub ReopeningADocumentWithoutAStartedLayerLeavesItStopped(ByVal name As String)
+        Dim folder = TestData.Standard()
+        Dim host As New Host(folder)
+        host.Start()
+        host.App.Save()
+        Dim doc = IO.Path.Combine(folder, "document.txt")
+        IO.File.WriteAllLines(doc, IO.File.ReadAllLines(doc).Where(Function(l) Not l.StartsWith("layer" & vbTab & "F" & vbTab & name & vbTab)))
+        Dim reopened As New Host(folder)
+        Assert.False(reopened.Ext.IsStarted)
+        Assert.True(reopened.Cmd("clsStart").Enabled)
+    End Sub
+
     <Fact> Public Sub RemovingTheRoadLayerResetsTheExtension()
         Dim host As New Host(TestData.Standard())
         host.Start()
