@@ -182,7 +182,7 @@ Partial Class frmOptions
         Me.Label6.Cursor = System.Windows.Forms.Cursors.Default
         Me.Label6.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label6.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.Label6.Location = New System.Drawing.Point(32, 136)
+        Me.Label6.Location = New System.Drawing.Point(32, 16)
         Me.Label6.Name = "Label6"
         Me.Label6.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.Label6.Size = New System.Drawing.Size(81, 13)
@@ -222,7 +222,7 @@ Partial Class frmOptions
         Me.Label12.Cursor = System.Windows.Forms.Cursors.Default
         Me.Label12.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label12.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.Label12.Location = New System.Drawing.Point(204, 136)
+        Me.Label12.Location = New System.Drawing.Point(204, 16)
         Me.Label12.Name = "Label12"
         Me.Label12.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.Label12.Size = New System.Drawing.Size(57, 13)
@@ -283,7 +283,7 @@ Partial Class frmOptions
         Me.cboCover.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cboCover.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.cboCover.ForeColor = System.Drawing.SystemColors.WindowText
-        Me.cboCover.Location = New System.Drawing.Point(124, 132)
+        Me.cboCover.Location = New System.Drawing.Point(124, 12)
         Me.cboCover.Name = "cboCover"
         Me.cboCover.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.cboCover.Size = New System.Drawing.Size(69, 21)
