@@ -105,6 +105,7 @@ Public Class clsOptions
         ' Fill the form before ShowDialog, which blocks until the user closes it.
         oForm.SetUpBoxes(m_pExtension, m_pApp)
         oForm.ShowDialog()
+        oForm.Dispose()
         oForm = Nothing
     End Sub
 

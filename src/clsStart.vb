@@ -121,6 +121,7 @@ Public Class clsStart
             m_pExtension.IsStarted = True
 
         End If
+        dlg.Dispose()
         dlg = Nothing
 
 
