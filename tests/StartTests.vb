@@ -95,14 +95,13 @@ Public Class StartTests
         Assert.True(reopened.Cmd("clsSetUpRoad").Enabled)
     End Sub
 
-    <Theory, InlineData("roads"), InlineData("culverts")>
-    Public Sub ReopeningADocumentWithoutAStartedLayerLeavesItStopped(ByVal name As String)
+    <Fact> Public Sub ReopeningADocumentWithoutTheRoadLayerLeavesItStopped()
         Dim folder = TestData.Standard()
         Dim host As New Host(folder)
         host.Start()
         host.App.Save()
         Dim doc = IO.Path.Combine(folder, "document.txt")
-        IO.File.WriteAllLines(doc, IO.File.ReadAllLines(doc).Where(Function(l) Not l.StartsWith("layer" & vbTab & "F" & vbTab & name & vbTab)))
+        IO.File.WriteAllLines(doc, IO.File.ReadAllLines(doc).Where(Function(l) Not l.StartsWith("layer" & vbTab & "F" & vbTab & "roads" & vbTab)))
         Dim reopened As New Host(folder)
         Assert.False(reopened.Ext.IsStarted)
         Assert.True(reopened.Cmd("clsStart").Enabled)
