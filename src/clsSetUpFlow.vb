@@ -1577,6 +1577,7 @@ ErrorHandler:
         End If
 
 476:
+        pEditor.StartOperation()
 477:
         pFCur = m_pCulvertLayer.Search(Nothing, False)
 478:

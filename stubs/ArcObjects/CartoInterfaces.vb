@@ -166,6 +166,7 @@ Namespace ESRI.ArcGIS.Editor
         ReadOnly Property EditState As esriEditState
         Sub StartEditing(ByVal workspace As IWorkspace)
         Sub StopEditing(ByVal saveChanges As Boolean)
+        Sub StartOperation()
         Sub StopOperation(ByVal menuText As String)
     End Interface
     Public Interface ISnapAgent

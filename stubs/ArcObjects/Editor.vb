@@ -48,7 +48,12 @@ Namespace ESRI.ArcGIS.Editor
         Public Sub StopEditing(ByVal saveChanges As Boolean) Implements IEditor.StopEditing
             If Workspace IsNot Nothing Then Workspace.StopEditing(saveChanges)
         End Sub
+        Public Sub StartOperation() Implements IEditor.StartOperation
+            Workspace.StartEditOperation()
+        End Sub
+        ''' <summary>As the library documents, stopping an operation that was never started raises an error.</summary>
         Public Sub StopOperation(ByVal menuText As String) Implements IEditor.StopOperation
+            If Not CType(Workspace, DataSourcesFile.ShapefileWorkspace).IsInEditOperation Then Throw New InvalidOperationException("No edit operation is open")
             Workspace.StopEditOperation()
         End Sub
 

@@ -546,6 +546,11 @@ Namespace ESRI.ArcGIS.DataSourcesFile
             Next
             m_Session = Nothing : m_Operation = Nothing : m_Undo.Clear()
         End Sub
+        Friend ReadOnly Property IsInEditOperation As Boolean
+            Get
+                Return m_Operation IsNot Nothing
+            End Get
+        End Property
         Public Sub StartEditOperation() Implements IWorkspaceEdit.StartEditOperation
             If m_Operation IsNot Nothing Then Throw New InvalidOperationException("An edit operation is already open")
             m_Operation = New Dictionary(Of ShapefileFeatureClass, Object)
