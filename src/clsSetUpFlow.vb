@@ -232,7 +232,7 @@ ErrorHandler:
         m_pWksEdit = CType(pWks, IWorkspaceEdit)
         i = 1
         pStepProgressor.Message = "Step " & i & " / 6 "
-        CanContinue = pTrackCancel.Continue
+        If Not (CanContinue And pTrackCancel.Continue) Then GoTo StepFailed
         pStepProgressor.Step()
 
 12:
@@ -254,7 +254,7 @@ ErrorHandler:
 
         i = 2
         pStepProgressor.Message = "Step " & i & " / 6 "
-        CanContinue = pTrackCancel.Continue
+        If Not (CanContinue And pTrackCancel.Continue) Then GoTo StepFailed
         pStepProgressor.Step()
 
 19:
@@ -267,7 +267,7 @@ ErrorHandler:
         CanContinue = SetUniqueID()
         i = 3
         pStepProgressor.Message = "Step " & i & " / 6 "
-        CanContinue = pTrackCancel.Continue
+        If Not (CanContinue And pTrackCancel.Continue) Then GoTo StepFailed
         pStepProgressor.Step()
 
 
@@ -279,18 +279,18 @@ ErrorHandler:
         m_pRefresh.Invalidate(esriScreenCache.esriAllScreenCaches)
         i = 4
         pStepProgressor.Message = "Step " & i & " / 6 "
-        CanContinue = pTrackCancel.Continue
+        If Not (CanContinue And pTrackCancel.Continue) Then GoTo StepFailed
         pStepProgressor.Step()
         ' m_ErLog must be set before DisplayErrorReport reads slot 0.
         m_ErLog = CType(VB6.CopyArray(SplitRoadsAtExistingCulverts()), Integer())
         i = 5
         pStepProgressor.Message = "Step " & i & " / 6 "
-        CanContinue = pTrackCancel.Continue
+        If Not (CanContinue And pTrackCancel.Continue) Then GoTo StepFailed
         pStepProgressor.Step()
         CanContinue = SetEndPointsId()
         i = 6
         pStepProgressor.Message = "Step " & i & " / 6 "
-        CanContinue = pTrackCancel.Continue
+        If Not (CanContinue And pTrackCancel.Continue) Then GoTo StepFailed
         pStepProgressor.Step()
 
 32:
@@ -310,7 +310,14 @@ ErrorHandler:
         pProgressDialog.HideDialog()
 
         Exit Sub
+StepFailed:
+        ' A step that failed or was cancelled ends the run and drops its unsaved edits.
+        If m_pWksEdit.IsBeingEdited = True Then m_pWksEdit.StopEditing(False)
+        pProgressDialog.HideDialog()
+        DisplayErrorReport(False)
+        Exit Sub
 ErrorHandler:
+        pProgressDialog.HideDialog()
         ' Any error drops the unsaved edits of the run.
         m_pWksEdit.StopEditing(False)
         ErrorHandling.HandleError(True, "ICommand_OnClick " & c_ModuleFileName & " " & ErrorHandling.GetErrorLineNumberString(Erl), Err.Number, Err.Source, Err.Description, 4, 0, 0, 0, 0)
@@ -1331,7 +1338,8 @@ ErrorHandler:
             pStepProgressor.Step()
 401:
             Dim ibr As Boolean
-            ibr = SetNetworkTopology()
+            ' A cancel drops the unsaved edits, as the dialog's Cancel does.
+            If CanContinue Then ibr = SetNetworkTopology() Else m_pWksEdit.StopEditing(False)
 402:
             DisplayErrorReport(ibr)
 403:
@@ -1355,6 +1363,7 @@ ErrorHandler:
 409:
         Exit Sub
 ErrorHandler:
+        pProgressDialog.HideDialog()
         m_pWksEdit.StopEditing(False)
         ErrorHandling.HandleError(True, "m_pr_HasFinished " & c_ModuleFileName & " " & ErrorHandling.GetErrorLineNumberString(Erl), Err.Number, Err.Source, Err.Description, 4, 0, 0, 0, 0)
     End Sub

@@ -57,6 +57,22 @@ Public Class FlowSetUpTests
         Assert.True(host.Cmd("clsRunAnalysis").Enabled)
     End Sub
 
+    <Fact> Public Sub AFailedStepStopsTheSetUp()
+        Dim folder = TestData.Standard()
+        Dim ws As ESRI.ArcGIS.Geodatabase.IFeatureWorkspace = New ESRI.ArcGIS.DataSourcesFile.ShapefileWorkspaceFactory().OpenFromFile(folder, 0)
+        Dim cursor = ws.OpenFeatureClass("roads").Search(Nothing, False)
+        Dim road = cursor.NextFeature
+        While road IsNot Nothing : road.Delete() : road = cursor.NextFeature : End While
+        Dim host = SetUpRoads(folder)
+        Dim messages As New List(Of String)
+        Ui.ExpectMessage(messages)
+        Ui.ExpectMessage(messages)
+        host.Click("clsSetUpFlow")
+        Assert.Equal({"no roads are present", "Network Setup Completed Unsuccessfuly!"}, messages)
+        Assert.False(host.Ext.HasTopology)
+        Assert.True(host.Cmd("clsSetUpFlow").Enabled)
+    End Sub
+
     Private Shared Function OpenBranchDialog(ByVal folder As String, ByRef host As Host) As Form
         host = SetUpRoads(folder)
         host.Click("clsSetUpFlow")
