@@ -1472,8 +1472,9 @@ ErrorHandler:
     End Function
     ''' <summary>
     ''' Order matters here. SetAllParents fills the neighbour fields, SetCulverts works on the CHILD
-    ''' = -1 roads, and EvaluateCulvertCode codes the culverts SetCulverts placed. Saving and
-    ''' setting HasTopology then disables the command.
+    ''' = -1 roads, and EvaluateCulvertCode codes the culverts SetCulverts placed. A failed step
+    ''' stops the others and drops the unsaved edits; after all three, saving and setting
+    ''' HasTopology disables the command.
     ''' </summary>
     Private Function SetNetworkTopology() As Boolean
         On Error GoTo ErrorHandler
@@ -1484,17 +1485,17 @@ ErrorHandler:
 458:
         m_pRefresh.Invalidate(esriScreenCache.esriAllScreenCaches)
 460:
-        bReturn = SetCulverts()
+        If bReturn Then bReturn = SetCulverts()
 462:
-        bReturn = EvaluateCulvertCode()
+        If bReturn Then bReturn = EvaluateCulvertCode()
 464:
         m_pRefresh.Invalidate(esriScreenCache.esriAllScreenCaches)
 465:
-        m_pWksEdit.StopEditing(True)
+        m_pWksEdit.StopEditing(bReturn)
 466:
-        m_pExtension.HasTopology = True
+        m_pExtension.HasTopology = bReturn
 467:
-        Return True
+        Return bReturn
 ErrorHandler:
         ' On error all unsaved edits are dropped.
         m_pWksEdit.StopEditing(False)
