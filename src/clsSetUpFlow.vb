@@ -948,11 +948,12 @@ ErrorHandler:
 260:
             End While
 261:
-            Me.SplitRoadWithStream(ipSelRoad, pFeat, lMaxRSAID, lLastRdId, lRSAIDIndex, lTopPointIndex, lFromPointIndex)
+            ' A road that crosses no stream is left as it is.
+            If ipSelRoad.SelectionSet.Count > 0 Then Me.SplitRoadWithStream(ipSelRoad, pFeat, lMaxRSAID, lLastRdId, lRSAIDIndex, lTopPointIndex, lFromPointIndex)
 262:
             ' The road is deleted only after its pieces exist as new features with copied
             ' attributes.
-            pFeat.Delete()
+            If ipSelRoad.SelectionSet.Count > 0 Then pFeat.Delete()
 263:
             ipSelRoad.Clear()
 264:

@@ -37,6 +37,8 @@ Public Class FlowSetUpTests
         ' A's lower piece is split where the stream crosses it and at the existing culvert.
         Assert.Equal(8, roads.Count)
         Assert.Equal(8, roads.Select(Function(r) r.Attributes("RSAID")).Distinct().Count())
+        ' A road that crosses no stream keeps the number step 2 gave it (1 to 6).
+        Assert.InRange(CInt(Row(roads, 65, 255, 165, 251.3)("RSAID")), 1, 6)
         Dim above = Row(roads, 335, 245, 280.08, 247.03), below = Row(roads, 280.08, 247.03, 200, 250), inStream = Row(roads, 200, 250, 165, 251.3)
         Assert.Equal(above("TOPT"), below("FROMPT"))
         Assert.NotEqual(below("TOPT"), inStream("FROMPT"))
