@@ -29,10 +29,9 @@ Public Class clsSetUpFlow
     '------------------------------------------------------------------------------
     <ComRegisterFunction()> _
     Public Shared Sub Reg(ByVal regKey As String)
-        ' Registers the class in both the ArcMap command and snap agent categories; Unreg removes
-        ' both.
+        ' Registers the class as an ArcMap command only: it is no snap agent. Unreg also removes it
+        ' from the snap agent category.
         Call ESRI.ArcGIS.Utility.CATIDs.MxCommands.Register(regKey)
-        Call ESRI.ArcGIS.Utility.CATIDs.SnapAgents.Register(regKey)
 
     End Sub
 
@@ -897,7 +896,7 @@ ErrorHandler:
         Debug.WriteLine("max road RSAID is" & lMaxRSAID)
 235:
 236:
-        sStreamsSF = m_pRoadLayer.FeatureClass.ShapeFieldName
+        sStreamsSF = m_pStreamLayer.FeatureClass.ShapeFieldName
 237:
 238:
         pCursorRoad = m_pRoadLayer.Search(Nothing, False)
