@@ -213,8 +213,8 @@ L0:
 
     ''' <summary>
     ''' The heights must be read before segments are flipped, because flipping compares them. All
-    ''' edits run in one edit session that is saved by StopEditing(True). Once the command finishes,
-    ''' IsSetUp turns it off.
+    ''' edits run in one edit session that is saved by StopEditing(True), or dropped when a step
+    ''' fails. Once the command finishes, IsSetUp turns it off.
     ''' </summary>
     Private Sub ICommand_OnClick() Implements ESRI.ArcGIS.SystemUI.ICommand.OnClick
         On Error GoTo L0
@@ -272,6 +272,8 @@ L0:
 201:    pRasterLayer = Nothing
         Exit Sub
 L0:
+        ' The session opened above is dropped, so the command can run again.
+        If Not pWsEdit Is Nothing AndAlso pWsEdit.IsBeingEdited() Then pWsEdit.StopEditing(False)
         HandleError(True, "ICommand_OnClick " _
             & c_sModuleFileName & " " & GetErrorLineNumberString(Erl()), _
             Err.Number, Err.Source, Err.Description, _
@@ -433,8 +435,7 @@ L0:
     ''' Turns every segment, selected or not, so that it runs from its higher end to its lower end,
     ''' swapping the two heights along with the shape. For example, ZFROM 102.5 and ZTO 104.0 become
     ''' a reversed line with ZFROM 104.0 and ZTO 102.5. Segments with equal heights are left as
-    ''' drawn. Both heights are read as doubles, so a segment whose height fields were never filled
-    ''' raises an error and ends the loop.
+    ''' drawn, and so are segments whose height fields were never filled (null).
     ''' </summary>
     Private Function SetFlowAlongSegments(ByRef pRoadLayer As IFeatureLayer) As Boolean
         On Error GoTo L0
@@ -446,6 +447,7 @@ L0:
 392:    lFromPtZIndx = pRoadLayer.FeatureClass.FindField(ZFNAME)
 393:    lToPtZIndx = pRoadLayer.FeatureClass.FindField(ZTNAME)
 398:    Do Until pFtr Is Nothing
+            If IsDBNull(pFtr.Value(lFromPtZIndx)) Or IsDBNull(pFtr.Value(lToPtZIndx)) Then GoTo 414
             '   with current feature
 399:        dFromZ = pFtr.Value(lFromPtZIndx)
 400:        dToZ = pFtr.Value(lToPtZIndx)
@@ -478,7 +480,7 @@ L0:
     ''' Grade is written as a whole percent: the height difference over a horizontal run, found by
     ''' treating the segment length as the slope length. For length 100 and end heights 106 and 100,
     ''' the run is sqrt(10000 - 36) = 99.82 and the grade is 6 * 100 / 99.82 = 6.01, stored as 6.
-    ''' Every feature is recomputed, selected or not.
+    ''' Every feature is recomputed, selected or not, except one whose heights were never filled.
     ''' </summary>
     Private Function EstimateGrade(ByRef pFClass As IFeatureClass) As Boolean
         On Error GoTo L0
@@ -497,6 +499,7 @@ L0:
 439:    pFtrCursor = pFClass.Search(Nothing, False)
 441:    pFtr = pFtrCursor.NextFeature
 443:    Do Until pFtr Is Nothing
+            If IsDBNull(pFtr.Value(lFromZIndx)) Or IsDBNull(pFtr.Value(lToZIndx)) Then GoTo 451
 444:        pPline = pFtr.Shape
 445:        dLength = pPline.Length
 446:        dZDiff = Math.Abs(pFtr.Value(lFromZIndx) - pFtr.Value(lToZIndx))
