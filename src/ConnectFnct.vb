@@ -86,9 +86,12 @@ Module ConnectFnct
                 pQFltr.WhereClause = "RSAID = " & aParents(i)
                 Dim pFdset As ESRI.ArcGIS.Geodatabase.IFeatureCursor = pRoad.Search(pQFltr, False)
                 Dim pElex As ESRI.ArcGIS.Geodatabase.IFeature = pFdset.NextFeature
-                pElex.Value(lCx) = lCulNo
-                pElex.Store()
-                SetUpstream(lCulNo, pRoad, pElex, lP1x, lP2x, lP3x, lCx)
+                ' A parent ID with no matching RSAID row is skipped.
+                If Not (pElex Is Nothing) Then
+                    pElex.Value(lCx) = lCulNo
+                    pElex.Store()
+                    SetUpstream(lCulNo, pRoad, pElex, lP1x, lP2x, lP3x, lCx)
+                End If
                 pQFltr = Nothing
                 pElex = Nothing
                 pFdset = Nothing
