@@ -25,6 +25,7 @@ Public Class clsEnforCon
     Private m_pApp As IApplication
     Private m_pExt As clsExt
     Private m_pBitmap As System.Drawing.Bitmap
+    Private m_hBitmap As Integer
 
     ''' <summary>
     ''' Registers the class in the ArcMap commands category so it can be added to a toolbar.
@@ -54,15 +55,16 @@ Public Class clsEnforCon
     End Sub
 #Region "ICommand Implementations"
     ''' <summary>
-    ''' Returns 0 when the resource bitmap failed to load. Each call creates a new GDI bitmap
-    ''' handle.
+    ''' Returns 0 when the resource bitmap failed to load. The GDI bitmap handle is made on the
+    ''' first call and returned again on every later one.
     ''' </summary>
     Private ReadOnly Property ebmap() As Integer Implements ESRI.ArcGIS.SystemUI.ICommand.Bitmap
         Get
             If m_pBitmap Is Nothing Then
                 Return 0
             End If
-            Return m_pBitmap.GetHbitmap().ToInt32()
+            If m_hBitmap = 0 Then m_hBitmap = m_pBitmap.GetHbitmap().ToInt32()
+            Return m_hBitmap
 
         End Get
     End Property

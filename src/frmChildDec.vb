@@ -254,7 +254,6 @@ Friend Class frmChildDec
                 'check if removal is needed
                 If colTmp.Item(i) = GetItemString(lsbList2, j) Then
                    colTmp.Remove(i)
-                   i = i - 1 'Keep from skiping a down cause i already got incremented
                 End If
             Next
             j = j + 1 'move to the next ditch
