@@ -29,10 +29,9 @@ Public Class clsSetUpFlow
     '------------------------------------------------------------------------------
     <ComRegisterFunction()> _
     Public Shared Sub Reg(ByVal regKey As String)
-        ' Registers the class in both the ArcMap command and snap agent categories; Unreg removes
-        ' both.
+        ' Registers the class as an ArcMap command only: it is no snap agent. Unreg also removes it
+        ' from the snap agent category.
         Call ESRI.ArcGIS.Utility.CATIDs.MxCommands.Register(regKey)
-        Call ESRI.ArcGIS.Utility.CATIDs.SnapAgents.Register(regKey)
 
     End Sub
 
@@ -232,7 +231,7 @@ ErrorHandler:
         m_pWksEdit = CType(pWks, IWorkspaceEdit)
         i = 1
         pStepProgressor.Message = "Step " & i & " / 6 "
-        CanContinue = pTrackCancel.Continue
+        If Not (CanContinue And pTrackCancel.Continue) Then GoTo StepFailed
         pStepProgressor.Step()
 
 12:
@@ -254,7 +253,7 @@ ErrorHandler:
 
         i = 2
         pStepProgressor.Message = "Step " & i & " / 6 "
-        CanContinue = pTrackCancel.Continue
+        If Not (CanContinue And pTrackCancel.Continue) Then GoTo StepFailed
         pStepProgressor.Step()
 
 19:
@@ -267,7 +266,7 @@ ErrorHandler:
         CanContinue = SetUniqueID()
         i = 3
         pStepProgressor.Message = "Step " & i & " / 6 "
-        CanContinue = pTrackCancel.Continue
+        If Not (CanContinue And pTrackCancel.Continue) Then GoTo StepFailed
         pStepProgressor.Step()
 
 
@@ -279,18 +278,18 @@ ErrorHandler:
         m_pRefresh.Invalidate(esriScreenCache.esriAllScreenCaches)
         i = 4
         pStepProgressor.Message = "Step " & i & " / 6 "
-        CanContinue = pTrackCancel.Continue
+        If Not (CanContinue And pTrackCancel.Continue) Then GoTo StepFailed
         pStepProgressor.Step()
         ' m_ErLog must be set before DisplayErrorReport reads slot 0.
         m_ErLog = CType(VB6.CopyArray(SplitRoadsAtExistingCulverts()), Integer())
         i = 5
         pStepProgressor.Message = "Step " & i & " / 6 "
-        CanContinue = pTrackCancel.Continue
+        If Not (CanContinue And pTrackCancel.Continue) Then GoTo StepFailed
         pStepProgressor.Step()
         CanContinue = SetEndPointsId()
         i = 6
         pStepProgressor.Message = "Step " & i & " / 6 "
-        CanContinue = pTrackCancel.Continue
+        If Not (CanContinue And pTrackCancel.Continue) Then GoTo StepFailed
         pStepProgressor.Step()
 
 32:
@@ -310,7 +309,14 @@ ErrorHandler:
         pProgressDialog.HideDialog()
 
         Exit Sub
+StepFailed:
+        ' A step that failed or was cancelled ends the run and drops its unsaved edits.
+        If m_pWksEdit.IsBeingEdited = True Then m_pWksEdit.StopEditing(False)
+        pProgressDialog.HideDialog()
+        DisplayErrorReport(False)
+        Exit Sub
 ErrorHandler:
+        pProgressDialog.HideDialog()
         ' Any error drops the unsaved edits of the run.
         m_pWksEdit.StopEditing(False)
         ErrorHandling.HandleError(True, "ICommand_OnClick " & c_ModuleFileName & " " & ErrorHandling.GetErrorLineNumberString(Erl), Err.Number, Err.Source, Err.Description, 4, 0, 0, 0, 0)
@@ -890,7 +896,7 @@ ErrorHandler:
         Debug.WriteLine("max road RSAID is" & lMaxRSAID)
 235:
 236:
-        sStreamsSF = m_pRoadLayer.FeatureClass.ShapeFieldName
+        sStreamsSF = m_pStreamLayer.FeatureClass.ShapeFieldName
 237:
 238:
         pCursorRoad = m_pRoadLayer.Search(Nothing, False)
@@ -941,11 +947,12 @@ ErrorHandler:
 260:
             End While
 261:
-            Me.SplitRoadWithStream(ipSelRoad, pFeat, lMaxRSAID, lLastRdId, lRSAIDIndex, lTopPointIndex, lFromPointIndex)
+            ' A road that crosses no stream is left as it is.
+            If ipSelRoad.SelectionSet.Count > 0 Then Me.SplitRoadWithStream(ipSelRoad, pFeat, lMaxRSAID, lLastRdId, lRSAIDIndex, lTopPointIndex, lFromPointIndex)
 262:
             ' The road is deleted only after its pieces exist as new features with copied
             ' attributes.
-            pFeat.Delete()
+            If ipSelRoad.SelectionSet.Count > 0 Then pFeat.Delete()
 263:
             ipSelRoad.Clear()
 264:
@@ -1331,7 +1338,8 @@ ErrorHandler:
             pStepProgressor.Step()
 401:
             Dim ibr As Boolean
-            ibr = SetNetworkTopology()
+            ' A cancel drops the unsaved edits, as the dialog's Cancel does.
+            If CanContinue Then ibr = SetNetworkTopology() Else m_pWksEdit.StopEditing(False)
 402:
             DisplayErrorReport(ibr)
 403:
@@ -1355,6 +1363,7 @@ ErrorHandler:
 409:
         Exit Sub
 ErrorHandler:
+        pProgressDialog.HideDialog()
         m_pWksEdit.StopEditing(False)
         ErrorHandling.HandleError(True, "m_pr_HasFinished " & c_ModuleFileName & " " & ErrorHandling.GetErrorLineNumberString(Erl), Err.Number, Err.Source, Err.Description, 4, 0, 0, 0, 0)
     End Sub
@@ -1463,8 +1472,9 @@ ErrorHandler:
     End Function
     ''' <summary>
     ''' Order matters here. SetAllParents fills the neighbour fields, SetCulverts works on the CHILD
-    ''' = -1 roads, and EvaluateCulvertCode codes the culverts SetCulverts placed. Saving and
-    ''' setting HasTopology then disables the command.
+    ''' = -1 roads, and EvaluateCulvertCode codes the culverts SetCulverts placed. A failed step
+    ''' stops the others and drops the unsaved edits; after all three, saving and setting
+    ''' HasTopology disables the command.
     ''' </summary>
     Private Function SetNetworkTopology() As Boolean
         On Error GoTo ErrorHandler
@@ -1475,17 +1485,17 @@ ErrorHandler:
 458:
         m_pRefresh.Invalidate(esriScreenCache.esriAllScreenCaches)
 460:
-        bReturn = SetCulverts()
+        If bReturn Then bReturn = SetCulverts()
 462:
-        bReturn = EvaluateCulvertCode()
+        If bReturn Then bReturn = EvaluateCulvertCode()
 464:
         m_pRefresh.Invalidate(esriScreenCache.esriAllScreenCaches)
 465:
-        m_pWksEdit.StopEditing(True)
+        m_pWksEdit.StopEditing(bReturn)
 466:
-        m_pExtension.HasTopology = True
+        m_pExtension.HasTopology = bReturn
 467:
-        Return True
+        Return bReturn
 ErrorHandler:
         ' On error all unsaved edits are dropped.
         m_pWksEdit.StopEditing(False)
@@ -1577,6 +1587,7 @@ ErrorHandler:
         End If
 
 476:
+        pEditor.StartOperation()
 477:
         pFCur = m_pCulvertLayer.Search(Nothing, False)
 478:

@@ -37,6 +37,8 @@ Public Class FlowSetUpTests
         ' A's lower piece is split where the stream crosses it and at the existing culvert.
         Assert.Equal(8, roads.Count)
         Assert.Equal(8, roads.Select(Function(r) r.Attributes("RSAID")).Distinct().Count())
+        ' A road that crosses no stream keeps the number step 2 gave it (1 to 6).
+        Assert.InRange(CInt(Row(roads, 65, 255, 165, 251.3)("RSAID")), 1, 6)
         Dim above = Row(roads, 335, 245, 280.08, 247.03), below = Row(roads, 280.08, 247.03, 200, 250), inStream = Row(roads, 200, 250, 165, 251.3)
         Assert.Equal(above("TOPT"), below("FROMPT"))
         Assert.NotEqual(below("TOPT"), inStream("FROMPT"))
@@ -55,6 +57,22 @@ Public Class FlowSetUpTests
         Assert.True(host.Ext.HasTopology)
         Assert.False(host.Cmd("clsSetUpFlow").Enabled)
         Assert.True(host.Cmd("clsRunAnalysis").Enabled)
+    End Sub
+
+    <Fact> Public Sub AFailedStepStopsTheSetUp()
+        Dim folder = TestData.Standard()
+        Dim ws As ESRI.ArcGIS.Geodatabase.IFeatureWorkspace = New ESRI.ArcGIS.DataSourcesFile.ShapefileWorkspaceFactory().OpenFromFile(folder, 0)
+        Dim cursor = ws.OpenFeatureClass("roads").Search(Nothing, False)
+        Dim road = cursor.NextFeature
+        While road IsNot Nothing : road.Delete() : road = cursor.NextFeature : End While
+        Dim host = SetUpRoads(folder)
+        Dim messages As New List(Of String)
+        Ui.ExpectMessage(messages)
+        Ui.ExpectMessage(messages)
+        host.Click("clsSetUpFlow")
+        Assert.Equal({"no roads are present", "Network Setup Completed Unsuccessfuly!"}, messages)
+        Assert.False(host.Ext.HasTopology)
+        Assert.True(host.Cmd("clsSetUpFlow").Enabled)
     End Sub
 
     Private Shared Function OpenBranchDialog(ByVal folder As String, ByRef host As Host) As Form
