@@ -307,7 +307,9 @@ Err.Number, Err.Source, Err.Description, _
 53:     End If
         'sets sed production on roads
 54:     bResult = SetSedProd()
+55:     If Not bResult Then m_pWksEdit.StopEditing(False) : Exit Sub
 56:     bResult = SetCulSed()
+57:     If Not bResult Then m_pWksEdit.StopEditing(False) : Exit Sub
 
         'refresh
 58:     m_pRefresh.Invalidate(-2)
@@ -329,8 +331,8 @@ Err.Number, Err.Source, Err.Description, _
     ''' <summary>
     ''' For each culvert, the field in slot 2 is replaced by the model's delivery potential at the
     ''' culvert point, unless it already holds 1. Slot 3 gets the road sediment gathered by SumUpSed
-    ''' times that value. Returns False on the first error. Culverts stored before that error keep
-    ''' their new values.
+    ''' times that value. Returns False on the first error, and OnClick then drops the session's
+    ''' edits.
     ''' </summary>
     Private Function SetCulSed() As Boolean
 		On Error GoTo errorHandler
@@ -376,7 +378,7 @@ Err.Number, Err.Source, Err.Description, _
 
 	''' <summary>
 	''' Writes the model's sediment production into road field slot 10 for every road feature.
-	''' Returns False on the first error, leaving the roads already stored.
+	''' Returns False on the first error, and OnClick then drops the session's edits.
 	''' </summary>
 	Private Function SetSedProd() As Boolean
 		On Error GoTo errorHandler
