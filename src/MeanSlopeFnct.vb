@@ -134,7 +134,7 @@ errorHandler:
 
         Dim meanMeanFieldID As Integer = pMeanTable.FindField("MEAN")
         Dim meanSlopeFieldID As Integer = pBuffClass.FindField("MEANSLOPE")
-        Dim oidFN As String = pMeanTable.OIDFieldName
+        Dim idFieldID As Integer = pBuffClass.FindField("Id")
 
         pWSEdit.StartEditing(False)
 
@@ -144,10 +144,9 @@ errorHandler:
         'loop through each segment and transfer its mean slope
         pQF = New QueryFilter
         Do While Not pFeat Is Nothing
-            ' The zonal table row is matched by OID arithmetic, taking the row whose OID is one
-            ' more than the buffer's OID. A buffer with no such row is skipped and keeps its
-            ' default MEANSLOPE.
-            pQF.WhereClause = oidFN & " = " & CStr(pFeat.OID + 1)
+            ' The zonal table row is matched by its zone VALUE, the buffer's Id. A buffer with no
+            ' such row is skipped and keeps its default MEANSLOPE.
+            pQF.WhereClause = "VALUE = " & CStr(pFeat.Value(idFieldID))
             pCurs = pMeanTable.Search(pQF, False)
             pRow = pCurs.NextRow
             If Not pRow Is Nothing Then

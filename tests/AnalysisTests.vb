@@ -67,6 +67,20 @@ Public Class AnalysisTests
         Assert.True(host.Cmd("clsCrtCulv").Enabled)
     End Sub
 
+    <Fact> Public Sub ABufferWithoutSlopeCellsLeavesTheOthersTheirOwnMeanSlope()
+        Dim folder = TestData.Standard()
+        ' No heights around road D, so its buffers get no row in the zonal table.
+        TestData.WriteDem(folder, "dem", 40, 40, 10, Function(x, y) If(x < 160 AndAlso y > 270, New Double?, TestData.Height(x, y)))
+        Dim host = FlowSetUpTests.SetUpFlow(folder)
+        Analyze(host)
+        Dim roads = TestData.Rows(folder, "roads")
+        Dim buffers = TestData.Rows(folder, IO.Path.GetFileNameWithoutExtension(IO.Directory.GetFiles(folder, "buff*.shp").Single()))
+        For Each b In buffers
+            Dim inGap = roads(CInt(b.Attributes("Id"))).Geometry.Coordinates.All(Function(c) c.X < 160 AndAlso c.Y > 270)
+            Assert.Equal(inGap, CDbl(b.Attributes("MEANSLOPE")) = 0)
+        Next
+    End Sub
+
     <Fact> Public Sub AnalysisRunsOnASmoothedDem()
         Dim folder = TestData.Standard()
         Dim host = FlowSetUpTests.SetUpFlow(folder)
