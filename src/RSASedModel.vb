@@ -460,6 +460,7 @@ L0:
         Exit Function
 L0:
         MsgBox("error in ComputeDistToStream " & GetErrorLineNumberString(Erl) & Err.Number)
+        m_iLastRadius = 0   'a failed run may have left the filled surface missing or stale, so the next run rebuilds it
         ComputeDistanceToStreams = False
     End Function
 
@@ -880,6 +881,8 @@ L0:
             pMouseCursor.SetCursor(0)
             pMouseCursor = Nothing
         End If
+        If Not pParameterFrm Is Nothing Then pParameterFrm.Close()
+        If Not pProgDlg Is Nothing Then pProgDlg.HideDialog()
         MsgBox("RSA SedModel -- " & GetErrorLineNumberString(Erl) & "error in ComputeSedimentProduction" & vbLf & Err.Number)
         Return False
 
