@@ -176,13 +176,15 @@ Herr:
         Dim iValue As Integer
         Dim lMaxValue As Integer
         pFCursor = pFClass.Search(Nothing, False)
-        ' Integer.MinValue is returned when the class has no features. GetMaxOfFields turns that
-        ' value into 0.
+        ' Null values are skipped. Integer.MinValue is returned when the class has no features or
+        ' only nulls. GetMaxOfFields turns that value into 0.
         lMaxValue = Integer.MinValue
         pFeat = pFCursor.NextFeature
         While Not pFeat Is Nothing
-            iValue = pFeat.Value(lIdx)
-            If iValue > lMaxValue Then lMaxValue = iValue
+            If Not IsDBNull(pFeat.Value(lIdx)) Then
+                iValue = pFeat.Value(lIdx)
+                If iValue > lMaxValue Then lMaxValue = iValue
+            End If
             pFeat = pFCursor.NextFeature
         End While
         GetMaxValue = lMaxValue
@@ -618,9 +620,9 @@ Herr:
         pFCursor = pFClass.Search(Nothing, False)
         pFeat = pFCursor.NextFeature
 
-        ' An empty class gives a sum of 0.
+        ' An empty class gives a sum of 0; null values are skipped.
         While Not pFeat Is Nothing
-            dSum = dSum + pFeat.Value(lFIndex)
+            If Not IsDBNull(pFeat.Value(lFIndex)) Then dSum = dSum + pFeat.Value(lFIndex)
             pFeat = pFCursor.NextFeature
         End While
         SumValuesOnField = dSum
