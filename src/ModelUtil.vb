@@ -343,7 +343,7 @@ ErrorHandler:
 
         While Not IsUniqueName(pWks, newName, DsType)
             rndNmbr = Int(rndObj.Next / 1000000 + 1)
-            newName = "Buff" + CStr(rndNmbr)
+            newName = baseName + CStr(rndNmbr)
         End While
 
         CreateUniqueRandomName = newName
@@ -396,8 +396,9 @@ ErrorHandler:
     End Function
 
     Public Function GetStringFieldValue(ByRef pFeat As ESRI.ArcGIS.Geodatabase.IFeature, ByRef lIndex As Integer, ByRef iDefault As String) As String
-        ' Only the index is checked; the field value is returned as it converts to String.
-        If lIndex > -1 Then Return pFeat.Value(lIndex)
+        ' An index of -1 or a null value returns the default; any other value is returned as it
+        ' converts to String.
+        If lIndex > -1 Then If Not IsDBNull(pFeat.Value(lIndex)) Then Return pFeat.Value(lIndex)
 
         Return iDefault
     End Function
