@@ -163,7 +163,7 @@ ErrorHandler:
     End Function
 
     Public Function ValidatePosInt(ByRef sString As String) As Boolean
-        If IsNumeric(sString) And Val(sString) > 0 Then Return True Else Return False
+        If IsNumeric(sString) And Val(sString) > 0 And Val(sString) = Int(Val(sString)) And Val(sString) <= Short.MaxValue Then Return True Else Return False
     End Function
 
     Public Function GetItemIndex(ByRef lsbList As System.Windows.Forms.ListBox, ByRef sItem As String) As Short

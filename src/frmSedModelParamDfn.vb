@@ -111,6 +111,9 @@ Partial Friend Class frmSedModelParam
         ElseIf Not (ValidatePosInt(tboMaxDist.Text)) Then
             MsgBox("Maximum distance must be positive integer number!")
             tboMaxDist.Focus()
+        ElseIf tboRadius.Enabled And Not (ValidatePosInt(tboRadius.Text)) Then
+            MsgBox("Cell radius must be positive integer number!")
+            tboRadius.Focus()
         Else
             m_bCanceled = False
             ' Hidden, not closed, so the properties stay readable.
@@ -222,8 +225,10 @@ Partial Friend Class frmSedModelParam
     End Sub
 
     Private Sub AddToChoices()
-        ' Does nothing unless a pool field is selected; the chosen field is taken out of the pool.
+        ' Does nothing unless a pool field is selected; the chosen field is taken out of the pool
+        ' and a field the row already held goes back to the end of the pool.
         If lsbFields.SelectedIndex >= 0 Then
+            If StrComp(GetItemString(lsbChoices, lsbWanted.SelectedIndex), "") Then lsbFields.Items.Add(GetItemString(lsbChoices, lsbWanted.SelectedIndex))
             SetItemString(lsbChoices, lsbWanted.SelectedIndex, GetItemString(lsbFields, lsbFields.SelectedIndex))
             lsbFields.Items.RemoveAt(lsbFields.SelectedIndex)
             Toggle(cmdOut, cmdIn)
