@@ -16,7 +16,7 @@ Public Class AnalysisTests
                                           Ui.Press(f, "cmdIn")
                                           Ui.Find(Of TextBox)(f, "tboMaxDist").Text = maxDist
                                           If radius IsNot Nothing Then
-                                              Ui.Find(Of CheckBox)(f, "chkSmooth").Checked = True
+                                              Ui.Find(Of CheckBox)(f, "chkSmooth").CheckState = CheckState.Checked
                                               Ui.Find(Of TextBox)(f, "tboRadius").Text = radius
                                           End If
                                           Ui.Press(f, "cmdOK")
@@ -101,20 +101,45 @@ Public Class AnalysisTests
         Assert.False(host.Ext.IsAnalyzed)
     End Sub
 
-    <Fact> Public Sub ANonNumericMaximumDistanceKeepsTheForm()
+    <Theory>
+    <InlineData("tboMaxDist", "far", "Maximum distance must be positive integer number!")>
+    <InlineData("tboRadius", "wide", "Cell radius must be positive integer number!")>
+    <InlineData("tboRadius", "40000", "Cell radius must be positive integer number!")>
+    Public Sub ABadNumberKeepsTheForm(ByVal box As String, ByVal text As String, ByVal message As String)
         Dim host = FlowSetUpTests.SetUpFlow(TestData.Standard())
         Dim messages As New List(Of String)
         Ui.ExpectMessage(messages)
         Ui.Expect("frmSedModelParam", Sub(f)
-                                          Ui.Find(Of TextBox)(f, "tboMaxDist").Text = "far"
+                                          Ui.Find(Of CheckBox)(f, "chkSmooth").CheckState = If(box = "tboRadius", CheckState.Checked, CheckState.Unchecked)
+                                          Ui.Find(Of TextBox)(f, box).Text = text
                                           Ui.ExpectMessage(messages)
                                           Ui.Press(f, "cmdOK")
                                           Assert.True(f.Visible)
                                           Ui.Press(f, "cmdCancel")
                                       End Sub)
         host.Click("clsRunAnalysis")
-        Assert.Equal("Maximum distance must be positive integer number!", messages(1))
+        Assert.Equal(message, messages(1))
         Assert.False(host.Ext.IsAnalyzed)
+    End Sub
+
+    <Fact> Public Sub ADoubleClickOnAFilledRowSendsItsFieldBackToThePool()
+        Dim host = FlowSetUpTests.SetUpFlow(TestData.Standard())
+        Ui.ExpectMessage(New List(Of String))
+        Dim pool As String() = Nothing, choice As String = Nothing
+        Ui.Expect("frmSedModelParam", Sub(f)
+                                          Dim fields = Ui.Find(Of ListBox)(f, "lsbFields")
+                                          fields.SelectedIndex = fields.Items.IndexOf("width")
+                                          Ui.Press(f, "cmdIn")
+                                          fields.SelectedIndex = fields.Items.IndexOf("grade")
+                                          GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(fields, {EventArgs.Empty})
+                                          pool = fields.Items.Cast(Of String).ToArray()
+                                          choice = CStr(Ui.Find(Of ListBox)(f, "lsbChoices").Items(0))
+                                          Ui.Press(f, "cmdCancel")
+                                      End Sub)
+        host.Click("clsRunAnalysis")
+        Assert.Equal("grade", choice)
+        Assert.Contains("width", pool)
+        Assert.DoesNotContain("grade", pool)
     End Sub
 
     <Fact> Public Sub SavedAnalysisShowsItsTotalAgainOnReopen()
