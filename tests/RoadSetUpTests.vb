@@ -77,7 +77,7 @@ Public Class RoadSetUpTests
 
     <Fact> Public Sub AnEndOnNoDataKeepsItsValue()
         Dim folder = TestData.Standard()
-        TestData.WriteDem(folder, "dem", 40, 40, 10, Function(x, y) If(y < 150, Nothing, TestData.Height(x, y)))
+        TestData.WriteDem(folder, "dem", 40, 40, 10, Function(x, y) If(y < 150, New Double?, TestData.Height(x, y)))
         Dim host As New Host(folder)
         host.Start()
         SetUpRoads(host, createNew:=True)
