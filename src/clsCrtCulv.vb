@@ -191,7 +191,8 @@ errHandler:
     End Property
     ''' <summary>
     ''' Runs when the tool is picked. It caches the layers, field indexes, sediment model, snap
-    ''' agent and marker symbol, and it opens an undoable edit session on the road workspace.
+    ''' agent and marker symbol, and it opens an undoable edit session on the road workspace unless
+    ''' one is already open.
     ''' </summary>
     Public Sub OnClick() Implements ESRI.ArcGIS.SystemUI.ICommand.OnClick
         On Error GoTo errHandler
@@ -233,7 +234,7 @@ errHandler:
         pDataset = m_pRoadLayer.FeatureClass
         m_pWksEdit = pDataset.Workspace
         ' True enables undo/redo, which the error handler in OnMouseDown depends on.
-        m_pWksEdit.StartEditing(True)
+        If Not m_pWksEdit.IsBeingEdited Then m_pWksEdit.StartEditing(True)
         ' Changed features and the culvert point are collected here, so one Invalidate call
         ' redraws only those areas.
         m_pRefresh = New InvalidArea
@@ -419,6 +420,7 @@ errHandler:
                         ' Reached when the click is at the segment's start and the segment has no
                         ' upstream roads. A segment with upstream roads takes the culvert here
                         ' without being split.
+                        m_pWksEdit.StopEditOperation()
                         Exit Sub
                     End If
 24:
@@ -433,6 +435,7 @@ errHandler:
 27:                         MsgBox("debug message: can't add on top of another culvert")
                             ' A to-road value of -1 is taken as a culvert already at this end, and
                             ' the click is refused.
+                            m_pWksEdit.StopEditOperation()
                             Exit Sub
                         Else
 28:                         pRoadFeature = Util.FindOneFeature((m_pRoadLayer.FeatureClass), "RSAID", lTemp)
@@ -525,7 +528,7 @@ errHandler:
 72:     pRoadPoly(1) = Nothing
 73:     pNewCulFeature = Nothing
 74:     pCulFeature = Nothing
-75:     pEditor.StopEditing(True)
+75:     If Not pEditor Is Nothing Then pEditor.StopEditing(True)
 76:     pEditor = Nothing
 
         Exit Sub

@@ -515,7 +515,7 @@ ERR_MOUSEMOVE:
         End If
 
         'start edit operation
-386:     m_pWksEdit.StartEditing(True)
+386:     If Not m_pWksEdit.IsBeingEdited Then m_pWksEdit.StartEditing(True)
 
         'find the old culvert
 389:     pOldCulv = FindFeatureNearPoint(m_pCulvLayer.FeatureClass, m_pCulvertPoint, 0.000000001)
@@ -797,7 +797,7 @@ CleanUp:
 635: pNewCulv = Nothing
 
     ' Saves and ends the editor session opened in OnMouseMove, on the early-exit paths too.
-    pEditor.StopEditing(True)
+    If Not pEditor Is Nothing Then pEditor.StopEditing(True)
     pEditor = Nothing
 
     Exit Sub

@@ -249,7 +249,7 @@ L0:
         m_pWksEdit = pDataSet.Workspace
         ' True turns on undo and redo, which the error path in OnMouseDown needs for
         ' UndoEditOperation.
-        m_pWksEdit.StartEditing(True)
+        If Not m_pWksEdit.IsBeingEdited Then m_pWksEdit.StartEditing(True)
 
 
         'set up a new invalid area for faster display .  This redraws only a portion of the map when invalidated with refresh
@@ -554,7 +554,7 @@ L0:
         pOldUpstream = Nothing
 
 
-        pEditor.StopEditing(True)
+        If Not pEditor Is Nothing Then pEditor.StopEditing(True)
 
         pEditor = Nothing
 

@@ -54,6 +54,11 @@ Public Class CulvertToolTests
     <Fact> Public Sub CreateThenRemoveACulvertOnARoad()
         Dim roadsBefore = Roads.Count, totalBefore = Total(), outletBefore = CDbl(Culvert(165, 251.3)("SED"))
         Use("clsCrtCulv", 165, 305)
+        ' The host repaints after the edit, which drops the marker: a second click without a move does nothing.
+        m_Host.App.CurrentTool.Refresh(0)
+        Dim p = m_Host.Pixel(165, 305)
+        m_Host.App.MouseDown(1, p.X, p.Y)
+        Ui.AssertNoError()
         Assert.Equal(roadsBefore + 1, Roads.Count)
         Dim added = Culvert(165, 305)
         Dim upper = Roads.Single(Function(r) r.Geometry.Coordinates(0).Y = 355)
@@ -84,6 +89,9 @@ Public Class CulvertToolTests
         ' Beyond a road's end the marker snaps onto the end itself.
         Refused("clsCrtCulv", 165, 362, "debug message: can't add there")
         Refused("clsCrtCulv", 357, 91, "debug message: can't add on top of another culvert")
+        ' A refused click leaves no edit operation open, so the next one adds.
+        Use("clsCrtCulv", 165, 305)
+        Culvert(165, 305)
     End Sub
 
     ''' <summary>Where road G runs on into H (TestData.Chain) a culvert takes the existing node; removing it reconnects them.</summary>
