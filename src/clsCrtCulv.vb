@@ -532,11 +532,13 @@ errHandler:
 76:     pEditor = Nothing
 
         Exit Sub
-' Stopping and then undoing the operation drops a partly made split or culvert. The undo relies on
-' StartEditing(True) in OnClick.
+' Stopping and then undoing an open operation drops a partly made split or culvert. The undo relies
+' on StartEditing(True) in OnClick.
 errHandler:
-        m_pWksEdit.StopEditOperation()
-        m_pWksEdit.UndoEditOperation()
+        If CType(m_pWksEdit, IWorkspaceEdit2).IsInEditOperation Then
+            m_pWksEdit.StopEditOperation()
+            m_pWksEdit.UndoEditOperation()
+        End If
         ErrorHandling.HandleError(True, "ITool_OnMouseDown " & c_ModuleFileName & " " & ErrorHandling.GetErrorLineNumberString(Erl), Err.Number, Err.Source, Err.Description, 4, 0, 0, 0, 0)
 
     End Sub

@@ -804,8 +804,10 @@ CleanUp:
 
 ' Stops, then undoes, the open operation. Each step is reversed only as far as it was reached.
 ERR_MOUSEUP:
-640: m_pWksEdit.StopEditOperation()
-641: m_pWksEdit.UndoEditOperation()
+    If CType(m_pWksEdit, IWorkspaceEdit2).IsInEditOperation Then
+640:   m_pWksEdit.StopEditOperation()
+641:   m_pWksEdit.UndoEditOperation()
+    End If
     If m_pWksEdit.IsBeingEdited Then m_pWksEdit.StopEditing(False)
     HandleError(True, "ITool_OnMouseUp " & c_ModuleFileName & " " & GetErrorLineNumberString(Erl), Err.Number, Err.Source, Err.Description, 4, 0, 0, 0, 0)
 

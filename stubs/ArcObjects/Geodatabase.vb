@@ -462,7 +462,7 @@ Namespace ESRI.ArcGIS.DataSourcesFile
 
     ''' <summary>A folder of shapefiles and its edit session: changes outside a session are written at once.</summary>
     Public Class ShapefileWorkspace
-        Implements IWorkspace, IFeatureWorkspace, IWorkspaceEdit, IDataset
+        Implements IWorkspace, IFeatureWorkspace, IWorkspaceEdit, IWorkspaceEdit2, IDataset
         Private ReadOnly m_Path As String
         Private ReadOnly m_Classes As New Dictionary(Of String, ShapefileFeatureClass)(StringComparer.OrdinalIgnoreCase)
         Private m_Session As Dictionary(Of ShapefileFeatureClass, Object)
@@ -546,6 +546,11 @@ Namespace ESRI.ArcGIS.DataSourcesFile
             Next
             m_Session = Nothing : m_Operation = Nothing : m_Undo.Clear()
         End Sub
+        Public ReadOnly Property IsInEditOperation As Boolean Implements IWorkspaceEdit2.IsInEditOperation
+            Get
+                Return m_Operation IsNot Nothing
+            End Get
+        End Property
         Public Sub StartEditOperation() Implements IWorkspaceEdit.StartEditOperation
             If m_Operation IsNot Nothing Then Throw New InvalidOperationException("An edit operation is already open")
             m_Operation = New Dictionary(Of ShapefileFeatureClass, Object)

@@ -159,6 +159,9 @@ Namespace ESRI.ArcGIS.Geodatabase
         Sub StopEditOperation()
         Sub UndoEditOperation()
     End Interface
+    Public Interface IWorkspaceEdit2
+        ReadOnly Property IsInEditOperation As Boolean
+    End Interface
     Public Interface IWorkspaceFactory
         Function OpenFromFile(ByVal fileName As String, ByVal hWnd As Integer) As IWorkspace
     End Interface
