@@ -507,7 +507,7 @@ ERR_MOUSEMOVE:
 
 378: If Not m_pCulvertPoint Is Nothing Then
 
-380:   If Not m_pNewPoint Is Nothing And Not m_pCulvertPoint.Compare(m_pNewPoint) = 0 Then
+380:   If Not m_pNewPoint Is Nothing AndAlso Not m_pCulvertPoint.Compare(m_pNewPoint) = 0 Then
 
 381:     If Not FindFeatureXPoint(m_pCulvLayer.FeatureClass, m_pNewPoint) Is Nothing Then
 382:       MsgBox("cannot add on top of another culvert")
@@ -620,10 +620,10 @@ ERR_MOUSEMOVE:
               'set the new parent's downstream segment field
 484:           SetUpstream(pNewParent.Value(lCulvx), m_pRoadLayer, pNewParent, lFTypex, lUpSegx, lDnSegx, lCulvx)
 486:
-            End If
 
-            'and recalc the sedprod of the new parent
-488:         RecalcSed(pNewParent.Value(lCulvx), lCulSedx, lSedProdx, lDelPotx, m_pRefresh)
+              'and recalc the sedprod of the new parent
+488:           RecalcSed(pNewParent.Value(lCulvx), lCulSedx, lSedProdx, lDelPotx, m_pRefresh)
+            End If
 
 490:         m_pRefresh.Add(pOldCulv.Extent)
 
@@ -642,7 +642,13 @@ ERR_MOUSEMOVE:
           'get the new target road segment
 501:       pOldRoad = FindFeatureXPoint(m_pRoadLayer.FeatureClass, m_pNewPoint)
 
-502:       If pOldRoad Is Nothing Then MsgBox("found no feature to move to")
+502:       If pOldRoad Is Nothing Then
+            MsgBox("found no feature to move to")
+            m_pWksEdit.StopEditOperation()
+            m_pWksEdit.UndoEditOperation()
+            m_pRefresh.Invalidate(esriScreenCache.esriAllScreenCaches)
+            GoTo CleanUp
+          End If
 
 505:       lNewCulvRoad = 2
 
@@ -669,6 +675,8 @@ ERR_MOUSEMOVE:
 
             Else
 518:           MsgBox("debug message: can't add there")
+              m_pWksEdit.StopEditOperation()
+              m_pWksEdit.UndoEditOperation()
 519:           m_pRefresh.Invalidate(esriScreenCache.esriAllScreenCaches)
 520:           GoTo CleanUp
             End If
@@ -681,6 +689,8 @@ ERR_MOUSEMOVE:
 525:         pSewSegx = pOldRoad.Value(lBuffx)
 526:         If pSewSegx = -1 Then
 527:           MsgBox("debug message: can't add on top of another culvert")
+              m_pWksEdit.StopEditOperation()
+              m_pWksEdit.UndoEditOperation()
 528:           m_pRefresh.Invalidate(esriScreenCache.esriAllScreenCaches)
 529:           GoTo CleanUp
             End If
@@ -756,9 +766,9 @@ ERR_MOUSEMOVE:
 605:       If Not pNewCulv Is Nothing Then
 606:         pNewCulv.Value(lCulSedx) = pNewCulv.Value(lDelPotx) * SumUpSed(m_pRoadLayer.FeatureClass, lSedProdx, "CULV", pNewCulv.Value(lCulId))
 609:
+610:         pNewCulv.Store()
+611:         m_pRefresh.Add(pNewCulv)
           End If
-610:       pNewCulv.Store()
-611:       m_pRefresh.Add(pNewCulv)
 
           'Mark the rest of the operation complete
 613:       m_pWksEdit.StopEditOperation()

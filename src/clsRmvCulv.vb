@@ -519,8 +519,8 @@ L0:
                         pOldUpstream = pBarrierFeats(UBound(pBarrierFeats))
                         If Not pOldUpstream Is Nothing Then
                             SetUpstream(pOldUpstream.Value(lHydIDx), m_pRoadLayer, pOldUpstream, lParent2x, lParent3x, lParent4x, lHydIDx)
+                            RecalcSed(pOldUpstream.Value(lHydIDx), lSedx, lSedProdx, lDelPotx, m_pRefresh)
                         End If
-                        RecalcSed(pOldUpstream.Value(lHydIDx), lSedx, lSedProdx, lDelPotx, m_pRefresh)
 
                         'refresh
                         m_pRefresh.Add((pCulvFeat.Extent))

@@ -10,11 +10,11 @@ Public Class CulvertToolTests
         AnalysisTests.Analyze(m_Host)
     End Sub
 
-    Private Sub Refused(ByVal tool As String, ByVal x As Double, ByVal y As Double, ByVal message As String)
+    Private Sub Refused(ByVal tool As String, ByVal x As Double, ByVal y As Double, ByVal message As String, Optional ByVal toX As Double = Double.NaN, Optional ByVal toY As Double = Double.NaN)
         Dim messages As New List(Of String)
         Dim before = {Roads.Count, Culverts.Count}
         Ui.ExpectMessage(messages)
-        Use(tool, x, y)
+        Use(tool, x, y, toX, toY)
         Assert.Equal(message, messages.Single())
         Assert.Equal(before, {Roads.Count, Culverts.Count})
     End Sub
@@ -92,6 +92,8 @@ Public Class CulvertToolTests
         ' A refused click leaves no edit operation open, so the next one adds.
         Use("clsCrtCulv", 165, 305)
         Culvert(165, 305)
+        ' The moved culvert is put back when its target is refused.
+        Refused("clsMoveCulv", 280.08, 247.03, "debug message: can't add there", 165, 362)
     End Sub
 
     ''' <summary>Where road G runs on into H (TestData.Chain) a culvert takes the existing node; removing it reconnects them.</summary>
