@@ -291,7 +291,7 @@ errHandler:
         m_pDisplay = Nothing
         m_pSymbol = Nothing
         ' Passing True saves the edits made while the tool was active.
-        If m_pWksEdit.IsBeingEdited Then
+        If Not m_pWksEdit Is Nothing AndAlso m_pWksEdit.IsBeingEdited Then
             m_pWksEdit.StopEditing(True)
         End If
         m_pWksEdit = Nothing
@@ -553,6 +553,8 @@ errHandler:
 
 
         On Error GoTo errHandler
+        ' Without the sediment model OnClick set up no snap agent, symbol or edit session.
+        If m_pSedModel Is Nothing Then Exit Sub
 602:
 603:
 604:

@@ -319,7 +319,7 @@ ErrHandler: HandleError(True, "ICommand_OnCreate " & c_ModuleFileName & " " & Ge
 262: m_pNewPoint = Nothing
 263: m_pDisplay = Nothing
 264: m_pSymbol = Nothing
-266: If m_pWksEdit.IsBeingEdited Then
+266: If Not m_pWksEdit Is Nothing AndAlso m_pWksEdit.IsBeingEdited Then
 267:   m_pWksEdit.StopEditing(True)
 268:
     End If
@@ -397,6 +397,8 @@ ERR_MOUSEDOWN:
   Private Sub ITool_OnMouseMove(ByVal Button As Integer, ByVal Shift As Integer, ByVal X As Integer, ByVal Y As Integer) Implements ESRI.ArcGIS.SystemUI.ITool.OnMouseMove
 
     On Error GoTo ERR_MOUSEMOVE
+    ' Without the sediment model OnClick set up no snap agents, symbol or workspace.
+    If m_pSedModel Is Nothing Then Exit Sub
 
     'snap to the nearest feature
 602:

@@ -96,6 +96,21 @@ Public Class CulvertToolTests
         Refused("clsMoveCulv", 280.08, 247.03, "debug message: can't add there", 165, 362)
     End Sub
 
+    ''' <summary>As in a document saved with a sediment model that is not installed: Move and Add say so, then do nothing.</summary>
+    <Fact> Public Sub WithoutTheSedimentModelTheToolsDoNothing()
+        m_Host.Ext.SedModelName = "Other Sediment Modeler"
+        Dim before = {Roads.Count, Culverts.Count}, messages As New List(Of String)
+        Ui.ExpectMessage(messages)
+        Ui.ExpectMessage(messages)
+        Use("clsMoveCulv", 280.08, 247.03, 345, 175)
+        Ui.ExpectMessage(messages)
+        Use("clsCrtCulv", 165, 305)
+        m_Host.App.SelectFeatures()
+        Ui.AssertNoError()
+        Assert.Equal(before, {Roads.Count, Culverts.Count})
+        Assert.Equal("Could not find the specified sediment modeler!" & vbLf & "Please check extensions.", messages.Last())
+    End Sub
+
     ''' <summary>Where road G runs on into H (TestData.Chain) a culvert takes the existing node; removing it reconnects them.</summary>
     <Fact> Public Sub CreateAtAJunctionThenRemoveReconnects()
         m_Folder = TestData.Chain()
