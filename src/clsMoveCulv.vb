@@ -319,7 +319,7 @@ ErrHandler: HandleError(True, "ICommand_OnCreate " & c_ModuleFileName & " " & Ge
 262: m_pNewPoint = Nothing
 263: m_pDisplay = Nothing
 264: m_pSymbol = Nothing
-266: If m_pWksEdit.IsBeingEdited Then
+266: If Not m_pWksEdit Is Nothing AndAlso m_pWksEdit.IsBeingEdited Then
 267:   m_pWksEdit.StopEditing(True)
 268:
     End If
@@ -397,6 +397,8 @@ ERR_MOUSEDOWN:
   Private Sub ITool_OnMouseMove(ByVal Button As Integer, ByVal Shift As Integer, ByVal X As Integer, ByVal Y As Integer) Implements ESRI.ArcGIS.SystemUI.ITool.OnMouseMove
 
     On Error GoTo ERR_MOUSEMOVE
+    ' Without the sediment model OnClick set up no snap agents, symbol or workspace.
+    If m_pSedModel Is Nothing Then Exit Sub
 
     'snap to the nearest feature
 602:
@@ -507,7 +509,7 @@ ERR_MOUSEMOVE:
 
 378: If Not m_pCulvertPoint Is Nothing Then
 
-380:   If Not m_pNewPoint Is Nothing And Not m_pCulvertPoint.Compare(m_pNewPoint) = 0 Then
+380:   If Not m_pNewPoint Is Nothing AndAlso Not m_pCulvertPoint.Compare(m_pNewPoint) = 0 Then
 
 381:     If Not FindFeatureXPoint(m_pCulvLayer.FeatureClass, m_pNewPoint) Is Nothing Then
 382:       MsgBox("cannot add on top of another culvert")
@@ -515,7 +517,7 @@ ERR_MOUSEMOVE:
         End If
 
         'start edit operation
-386:     m_pWksEdit.StartEditing(True)
+386:     If Not m_pWksEdit.IsBeingEdited Then m_pWksEdit.StartEditing(True)
 
         'find the old culvert
 389:     pOldCulv = FindFeatureNearPoint(m_pCulvLayer.FeatureClass, m_pCulvertPoint, 0.000000001)
@@ -620,10 +622,10 @@ ERR_MOUSEMOVE:
               'set the new parent's downstream segment field
 484:           SetUpstream(pNewParent.Value(lCulvx), m_pRoadLayer, pNewParent, lFTypex, lUpSegx, lDnSegx, lCulvx)
 486:
-            End If
 
-            'and recalc the sedprod of the new parent
-488:         RecalcSed(pNewParent.Value(lCulvx), lCulSedx, lSedProdx, lDelPotx, m_pRefresh)
+              'and recalc the sedprod of the new parent
+488:           RecalcSed(pNewParent.Value(lCulvx), lCulSedx, lSedProdx, lDelPotx, m_pRefresh)
+            End If
 
 490:         m_pRefresh.Add(pOldCulv.Extent)
 
@@ -642,7 +644,13 @@ ERR_MOUSEMOVE:
           'get the new target road segment
 501:       pOldRoad = FindFeatureXPoint(m_pRoadLayer.FeatureClass, m_pNewPoint)
 
-502:       If pOldRoad Is Nothing Then MsgBox("found no feature to move to")
+502:       If pOldRoad Is Nothing Then
+            MsgBox("found no feature to move to")
+            m_pWksEdit.StopEditOperation()
+            m_pWksEdit.UndoEditOperation()
+            m_pRefresh.Invalidate(esriScreenCache.esriAllScreenCaches)
+            GoTo CleanUp
+          End If
 
 505:       lNewCulvRoad = 2
 
@@ -669,6 +677,8 @@ ERR_MOUSEMOVE:
 
             Else
 518:           MsgBox("debug message: can't add there")
+              m_pWksEdit.StopEditOperation()
+              m_pWksEdit.UndoEditOperation()
 519:           m_pRefresh.Invalidate(esriScreenCache.esriAllScreenCaches)
 520:           GoTo CleanUp
             End If
@@ -681,6 +691,8 @@ ERR_MOUSEMOVE:
 525:         pSewSegx = pOldRoad.Value(lBuffx)
 526:         If pSewSegx = -1 Then
 527:           MsgBox("debug message: can't add on top of another culvert")
+              m_pWksEdit.StopEditOperation()
+              m_pWksEdit.UndoEditOperation()
 528:           m_pRefresh.Invalidate(esriScreenCache.esriAllScreenCaches)
 529:           GoTo CleanUp
             End If
@@ -756,9 +768,9 @@ ERR_MOUSEMOVE:
 605:       If Not pNewCulv Is Nothing Then
 606:         pNewCulv.Value(lCulSedx) = pNewCulv.Value(lDelPotx) * SumUpSed(m_pRoadLayer.FeatureClass, lSedProdx, "CULV", pNewCulv.Value(lCulId))
 609:
+610:         pNewCulv.Store()
+611:         m_pRefresh.Add(pNewCulv)
           End If
-610:       pNewCulv.Store()
-611:       m_pRefresh.Add(pNewCulv)
 
           'Mark the rest of the operation complete
 613:       m_pWksEdit.StopEditOperation()
@@ -797,15 +809,17 @@ CleanUp:
 635: pNewCulv = Nothing
 
     ' Saves and ends the editor session opened in OnMouseMove, on the early-exit paths too.
-    pEditor.StopEditing(True)
+    If Not pEditor Is Nothing Then pEditor.StopEditing(True)
     pEditor = Nothing
 
     Exit Sub
 
 ' Stops, then undoes, the open operation. Each step is reversed only as far as it was reached.
 ERR_MOUSEUP:
-640: m_pWksEdit.StopEditOperation()
-641: m_pWksEdit.UndoEditOperation()
+    If CType(m_pWksEdit, IWorkspaceEdit2).IsInEditOperation Then
+640:   m_pWksEdit.StopEditOperation()
+641:   m_pWksEdit.UndoEditOperation()
+    End If
     If m_pWksEdit.IsBeingEdited Then m_pWksEdit.StopEditing(False)
     HandleError(True, "ITool_OnMouseUp " & c_ModuleFileName & " " & GetErrorLineNumberString(Erl), Err.Number, Err.Source, Err.Description, 4, 0, 0, 0, 0)
 

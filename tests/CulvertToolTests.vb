@@ -10,11 +10,11 @@ Public Class CulvertToolTests
         AnalysisTests.Analyze(m_Host)
     End Sub
 
-    Private Sub Refused(ByVal tool As String, ByVal x As Double, ByVal y As Double, ByVal message As String)
+    Private Sub Refused(ByVal tool As String, ByVal x As Double, ByVal y As Double, ByVal message As String, Optional ByVal toX As Double = Double.NaN, Optional ByVal toY As Double = Double.NaN)
         Dim messages As New List(Of String)
         Dim before = {Roads.Count, Culverts.Count}
         Ui.ExpectMessage(messages)
-        Use(tool, x, y)
+        Use(tool, x, y, toX, toY)
         Assert.Equal(message, messages.Single())
         Assert.Equal(before, {Roads.Count, Culverts.Count})
     End Sub
@@ -54,6 +54,11 @@ Public Class CulvertToolTests
     <Fact> Public Sub CreateThenRemoveACulvertOnARoad()
         Dim roadsBefore = Roads.Count, totalBefore = Total(), outletBefore = CDbl(Culvert(165, 251.3)("SED"))
         Use("clsCrtCulv", 165, 305)
+        ' The host repaints after the edit, which drops the marker: a second click without a move does nothing.
+        m_Host.App.CurrentTool.Refresh(0)
+        Dim p = m_Host.Pixel(165, 305)
+        m_Host.App.MouseDown(1, p.X, p.Y)
+        Ui.AssertNoError()
         Assert.Equal(roadsBefore + 1, Roads.Count)
         Dim added = Culvert(165, 305)
         Dim upper = Roads.Single(Function(r) r.Geometry.Coordinates(0).Y = 355)
@@ -84,6 +89,26 @@ Public Class CulvertToolTests
         ' Beyond a road's end the marker snaps onto the end itself.
         Refused("clsCrtCulv", 165, 362, "debug message: can't add there")
         Refused("clsCrtCulv", 357, 91, "debug message: can't add on top of another culvert")
+        ' A refused click leaves no edit operation open, so the next one adds.
+        Use("clsCrtCulv", 165, 305)
+        Culvert(165, 305)
+        ' The moved culvert is put back when its target is refused.
+        Refused("clsMoveCulv", 280.08, 247.03, "debug message: can't add there", 165, 362)
+    End Sub
+
+    ''' <summary>As in a document saved with a sediment model that is not installed: Move and Add say so, then do nothing.</summary>
+    <Fact> Public Sub WithoutTheSedimentModelTheToolsDoNothing()
+        m_Host.Ext.SedModelName = "Other Sediment Modeler"
+        Dim before = {Roads.Count, Culverts.Count}, messages As New List(Of String)
+        Ui.ExpectMessage(messages)
+        Ui.ExpectMessage(messages)
+        Use("clsMoveCulv", 280.08, 247.03, 345, 175)
+        Ui.ExpectMessage(messages)
+        Use("clsCrtCulv", 165, 305)
+        m_Host.App.SelectFeatures()
+        Ui.AssertNoError()
+        Assert.Equal(before, {Roads.Count, Culverts.Count})
+        Assert.Equal("Could not find the specified sediment modeler!" & vbLf & "Please check extensions.", messages.Last())
     End Sub
 
     ''' <summary>Where road G runs on into H (TestData.Chain) a culvert takes the existing node; removing it reconnects them.</summary>

@@ -53,7 +53,7 @@ Namespace ESRI.ArcGIS.Editor
         End Sub
         ''' <summary>As the library documents, stopping an operation that was never started raises an error.</summary>
         Public Sub StopOperation(ByVal menuText As String) Implements IEditor.StopOperation
-            If Not CType(Workspace, DataSourcesFile.ShapefileWorkspace).IsInEditOperation Then Throw New InvalidOperationException("No edit operation is open")
+            If Not CType(Workspace, IWorkspaceEdit2).IsInEditOperation Then Throw New InvalidOperationException("No edit operation is open")
             Workspace.StopEditOperation()
         End Sub
 
