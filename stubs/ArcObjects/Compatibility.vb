@@ -62,5 +62,11 @@ Namespace ErrorHandlerUI
         Public Sub AppendErrorText(ByVal text As String)
             m_Text.AppendText(text & Environment.NewLine)
         End Sub
+        ''' <summary>The user's close only hides the dialog, so it stays for the next error.</summary>
+        Protected Overrides Sub OnFormClosing(ByVal e As FormClosingEventArgs)
+            If e.CloseReason <> CloseReason.UserClosing Then Return
+            e.Cancel = True
+            Hide()
+        End Sub
     End Class
 End Namespace
