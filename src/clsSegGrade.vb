@@ -26,6 +26,7 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
     Private m_frmGF As frmGradeField
     Private m_pFeatSel As IFeatureSelection
     Private m_pFeature As IFeature
+    Private m_bStartedEdit As Boolean
 
 #Region "COM Registration Function(s)"
     <ComRegisterFunction()> Public Shared Sub Reg(ByVal regKey As String)
@@ -155,10 +156,11 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
         pDataset = m_pFeatClass
 
         m_pWksEdit = pDataset.Workspace
-        ' Editing starts only if no session is open. Deactivate still stops and saves whatever
-        ' session is open, even one this tool did not start.
+        ' Editing starts only if no session is open. Deactivate stops and saves only a session
+        ' started here.
         If m_pWksEdit.IsBeingEdited = False Then
             m_pWksEdit.StartEditing(True)
+            m_bStartedEdit = True
         End If
 
         ' This is -1 when the road class has no field named by GradeName. Every later Value read
@@ -191,16 +193,19 @@ Sub_Err:
         m_pFeatSel = Nothing
         m_pFeatClass = Nothing
         If m_pWksEdit Is Nothing Then
-        Else
+        ElseIf m_bStartedEdit And m_pWksEdit.IsBeingEdited Then
             ' True saves every edit made in the workspace during the session, not only the grade
             ' changes.
             m_pWksEdit.StopEditing(True)
         End If
         m_pWksEdit = Nothing
+        m_bStartedEdit = False
 
-        m_frmGF.Hide()
-        m_frmGF.Close()
-        m_frmGF = Nothing
+        If Not m_frmGF Is Nothing Then
+            m_frmGF.Hide()
+            m_frmGF.Close()
+            m_frmGF = Nothing
+        End If
 
         ITool_Deactivate = True
     End Function
@@ -226,6 +231,7 @@ Sub_Err:
     Sub ITool_OnMouseDown(ByVal Button As Integer, ByVal Shift As Integer, ByVal X As Integer, ByVal Y As Integer) Implements ESRI.ArcGIS.SystemUI.ITool.OnMouseDown
         'Select a road based on point selected for updating the road grade
         On Error GoTo Sub_Err
+        Dim bEditOp As Boolean
         ' Any button other than the left one stores the grade. It does so only when a road is
         ' selected and the form holds a number; otherwise the click does nothing and the selection
         ' stays.
@@ -235,11 +241,13 @@ Sub_Err:
                     ' The edit operation makes the grade change a single undoable step. It is
                     ' nested inside the edit session started in OnClick.
                     m_pWksEdit.StartEditOperation()
+                    bEditOp = True
                     ' CShort raises an error for text outside the Short range, for example 40000.
-                    ' That error goes to the handler, which shows its number.
+                    ' That error goes to the handler, which drops the operation and shows its number.
                     m_pFeature.Value(m_lGradeIndex) = CShort(m_frmGF.GradeValue)
                     m_pFeature.Store()
                     m_pWksEdit.StopEditOperation()
+                    bEditOp = False
                     m_pFeatSel.Clear()
                     m_pRefresh.Invalidate(esriScreenCache.esriAllScreenCaches)
                     ' Once the box is blank, IsNumeric is false, so later non-left clicks store
@@ -270,6 +278,11 @@ Sub_Err:
 
         Exit Sub
 Sub_Err:
+        ' An operation the error left open is stopped and undone, so the next save can start one.
+        If bEditOp Then
+            m_pWksEdit.StopEditOperation()
+            m_pWksEdit.UndoEditOperation()
+        End If
         MsgBox("error " & Err.Number)
     End Sub
 
@@ -288,10 +301,11 @@ Sub_Err:
     Private Sub m_pExt_IsStopping() Handles m_pExt.IsStopping
         If Not m_frmGF Is Nothing Then
             m_frmGF.Hide()
+            m_frmGF.Close()
             m_frmGF = Nothing
         End If
         If Not m_pWksEdit Is Nothing Then
-            If m_pWksEdit.IsBeingEdited Then
+            If m_pWksEdit.IsBeingEdited And m_bStartedEdit Then
                 ' Pending edits are saved when the extension stops, even if the tool is still
                 ' active.
                 m_pWksEdit.StopEditing(True)
