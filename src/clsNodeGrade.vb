@@ -48,6 +48,9 @@ Imports ESRI.ArcGIS.Editor
     Private m_pNewPoint As IPoint
     Private m_pSnapAgent As IFeatureSnapAgent
     Private pEditor As IEditor
+    ' Set when OnClick starts the editor's or the workspace's session; Deactivate stops only those.
+    Private m_bStartedEditor As Boolean
+    Private m_bStartedEdit As Boolean
 
     ''' <summary>
     ''' Registers the class in the ArcMap commands category so it can be added to toolbars.
@@ -90,7 +93,9 @@ Imports ESRI.ArcGIS.Editor
 #Region "Command Overrides"
     Private ReadOnly Property Bitmap() As Integer Implements ESRI.ArcGIS.SystemUI.ICommand.Bitmap
         Get
-            Bitmap = CObj(m_pBitmap)
+            If Not m_pBitmap Is Nothing Then
+                Bitmap = m_pBitmap.GetHbitmap().ToInt32()
+            End If
         End Get
     End Property
     Private ReadOnly Property Caption() As String Implements ESRI.ArcGIS.SystemUI.ICommand.Caption
@@ -190,6 +195,7 @@ Imports ESRI.ArcGIS.Editor
             Dim pDataset As IDataset
             pDataset = m_pExt.RoadLayer.FeatureClass
             pEditor.StartEditing(pDataset.Workspace)
+            m_bStartedEditor = True
         End If
         m_pSymbol = New SimpleMarkerSymbol
         ' With a NotXOrPen raster op, drawing the same marker twice at one spot restores the
@@ -209,6 +215,7 @@ Imports ESRI.ArcGIS.Editor
         m_pWksEdit = pDS.Workspace
         If m_pWksEdit.IsBeingEdited = False Then
             m_pWksEdit.StartEditing(True)
+            m_bStartedEdit = True
         End If
 
         ' FindField gives -1 when the road layer lacks the grade field, which disables
@@ -239,13 +246,15 @@ ErrorHandler:
         m_pNewPoint = Nothing
         m_pDisplay = Nothing
         m_pSymbol = Nothing
-        If Not m_pWksEdit Is Nothing Then
+        If m_bStartedEdit Then
             ' True saves the edits made while the tool was active.
             m_pWksEdit.StopEditing(True)
         End If
         m_pWksEdit = Nothing
+        m_bStartedEdit = False
 
-        pEditor.StopEditing(True)
+        If m_bStartedEditor Then pEditor.StopEditing(True)
+        m_bStartedEditor = False
 
         pEditor = Nothing
 
@@ -269,6 +278,8 @@ ErrorHandler:
     End Sub
     ' Mouse Down
     Private Sub ITool_OnMouseDown(ByVal Button As Integer, ByVal Shift As Integer, ByVal X As Integer, ByVal Y As Integer) Implements ESRI.ArcGIS.SystemUI.ITool.OnMouseDown
+        On Error GoTo ErrorHandler
+        Dim bEditOp As Boolean
         If Not (m_pNewPoint Is Nothing) Then ' is mouse in a map view
             ' Runs only after a mouse move has set m_pNewPoint. All edits from one click form one
             ' edit operation, so one undo reverses the whole change.
@@ -276,6 +287,7 @@ ErrorHandler:
 
             'start an edit operation
             m_pWksEdit.StartEditOperation()
+            bEditOp = True
             ' The left button raises the grade by one and any other button lowers it, e.g. a
             ' stored grade of 6 becomes 7 or 5 on every segment meeting at the node.
             If Button = 1 Then
@@ -285,6 +297,14 @@ ErrorHandler:
             End If
             m_pWksEdit.StopEditOperation()
         End If
+        Exit Sub
+ErrorHandler:
+        ' An operation the error left open is stopped and undone, so the next click can start one.
+        If bEditOp Then
+            m_pWksEdit.StopEditOperation()
+            m_pWksEdit.UndoEditOperation()
+        End If
+        MsgBox("error in adjust grade: " & Err.Number)
     End Sub
     ' Mouse Move
     Private Sub ITool_OnMouseMove(ByVal Button As Integer, ByVal Shift As Integer, ByVal X As Integer, ByVal Y As Integer) Implements ESRI.ArcGIS.SystemUI.ITool.OnMouseMove
@@ -308,7 +328,9 @@ ErrorHandler:
     ' return bitmap cursor resource id
     Private ReadOnly Property ITool_Cursor() As Integer Implements ESRI.ArcGIS.SystemUI.ITool.Cursor
         Get
-            ITool_Cursor = CObj(m_pMouseCur)
+            If Not m_pMouseCur Is Nothing Then
+                ITool_Cursor = m_pMouseCur.Handle.ToInt32()
+            End If
         End Get
     End Property
 #End Region
