@@ -51,6 +51,9 @@ Imports ESRI.ArcGIS.Editor
     Private m_pNewPoint As IPoint
     Private m_pSnapAgent As IFeatureSnapAgent
     Private pEditor As IEditor
+    ' Set when OnClick starts the editor's or the workspace's session; Deactivate stops only those.
+    Private m_bStartedEditor As Boolean
+    Private m_bStartedEdit As Boolean
 
     <ComRegisterFunction()> _
     Public Overloads Shared Sub Reg(ByVal regKey As String)
@@ -87,7 +90,9 @@ Imports ESRI.ArcGIS.Editor
 #Region "Command Overrides"
     Private ReadOnly Property Bitmap() As Integer Implements ESRI.ArcGIS.SystemUI.ICommand.Bitmap
         Get
-            Bitmap = CObj(m_pBitmap)
+            If Not m_pBitmap Is Nothing Then
+                Bitmap = m_pBitmap.GetHbitmap().ToInt32()
+            End If
         End Get
     End Property
     Private ReadOnly Property Caption() As String Implements ESRI.ArcGIS.SystemUI.ICommand.Caption
@@ -183,6 +188,7 @@ Imports ESRI.ArcGIS.Editor
             Dim pDataset As IDataset
             pDataset = m_pExt.RoadLayer.FeatureClass
             pEditor.StartEditing(pDataset.Workspace)
+            m_bStartedEditor = True
         End If
         m_pSymbol = New SimpleMarkerSymbol
         ' NotXOrPen lets a second draw at the same spot erase the marker.
@@ -200,6 +206,7 @@ Imports ESRI.ArcGIS.Editor
         m_pWksEdit = pDS.Workspace
         If m_pWksEdit.IsBeingEdited = False Then
             m_pWksEdit.StartEditing(True)
+            m_bStartedEdit = True
         End If
 
         ' The road layer's selection shows the current pair.
@@ -233,14 +240,16 @@ ErrorHandler:
         ' Clear the highlight, then repaint below, so no selection is left after the tool is
         ' switched off.
         m_pFeatSel.Clear()
-        If Not m_pWksEdit Is Nothing Then
+        If m_bStartedEdit Then
             m_pWksEdit.StopEditing(True)
         End If
         m_pWksEdit = Nothing
+        m_bStartedEdit = False
         m_pRefresh.Invalidate(esriScreenCache.esriAllScreenCaches)
         m_pFeatSel = Nothing
         m_pRefresh = Nothing
-        pEditor.StopEditing(True)
+        If m_bStartedEditor Then pEditor.StopEditing(True)
+        m_bStartedEditor = False
         pEditor = Nothing
 
         ITool_Deactivate = True
@@ -303,13 +312,15 @@ ErrorHandler:
     End Sub
     ' Mouse Up
     Private Sub ITool_OnMouseUp(ByVal Button As Integer, ByVal Shift As Integer, ByVal X As Integer, ByVal Y As Integer) Implements ESRI.ArcGIS.SystemUI.ITool.OnMouseUp
-
+        On Error GoTo ErrorHandler
+        Dim bEditOp As Boolean
         ' Merges only two distinct features whose slots are still filled.
         If Button = 1 Then
-            If Not (e1 = e2) And Not (m_pFeatures(e1) Is Nothing) And _
+            If Not (e1 = e2) AndAlso Not (m_pFeatures(e1) Is Nothing) AndAlso _
                 Not (m_pFeatures(e2) Is Nothing) Then
                 ' The merge is one edit operation, so one undo reverses it.
                 m_pWksEdit.StartEditOperation()
+                bEditOp = True
 
                 Dim pRoad1, pRoad2 As IPolyline
                 ' Both shapes are read before the first feature's shape is replaced by the merged
@@ -324,6 +335,7 @@ ErrorHandler:
 
                 m_pRefresh.Add(m_pFeatures(e1))
                 m_pWksEdit.StopEditOperation()
+                bEditOp = False
                 m_pRefresh.Invalidate(esriScreenCache.esriAllScreenCaches)
 
             End If
@@ -332,6 +344,14 @@ ErrorHandler:
             e1 = 0
             e2 = 0
         End If
+        Exit Sub
+ErrorHandler:
+        ' An operation the error left open is stopped and undone, so the next merge can start one.
+        If bEditOp Then
+            m_pWksEdit.StopEditOperation()
+            m_pWksEdit.UndoEditOperation()
+        End If
+        MsgBox(Err.Number)
     End Sub
     ' Refresh
     Private Sub ITool_Refresh(ByVal hDC As Integer) Implements ESRI.ArcGIS.SystemUI.ITool.Refresh
@@ -342,7 +362,9 @@ ErrorHandler:
     ' return bitmap cursor resource id
     Private ReadOnly Property ITool_Cursor() As Integer Implements ESRI.ArcGIS.SystemUI.ITool.Cursor
         Get
-            ITool_Cursor = CObj(m_pMouseCur)
+            If Not m_pMouseCur Is Nothing Then
+                ITool_Cursor = m_pMouseCur.Handle.ToInt32()
+            End If
         End Get
     End Property
 #End Region
@@ -381,8 +403,9 @@ ErrorHandler:
         e2 = e2 + 1
         If e2 > u Then
             e1 = e1 + 1
-            ' No pair can start at the last index, so e1 wraps to the lower bound.
-            If e1 = u Then
+            ' No pair can start at the last index, or past it when this press found fewer features
+            ' than the last, so e1 wraps to the lower bound.
+            If e1 >= u Then
                 e1 = l
             End If
             e2 = e1 + 1
