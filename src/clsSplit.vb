@@ -50,6 +50,9 @@ Public Class clsSplit
     Dim m_pSymbol As ISymbol
     Dim m_pNewPoint As IPoint
     Dim m_pSnapAgent As IFeatureSnapAgent
+    ' Set when OnClick starts the editor's or the workspace's session; Deactivate stops only those.
+    Dim m_bStartedEditor As Boolean
+    Dim m_bStartedEdit As Boolean
 
 
     ''' <summary>
@@ -78,7 +81,9 @@ Public Class clsSplit
 
     Private ReadOnly Property ICommand_Bitmap() As Integer Implements ESRI.ArcGIS.SystemUI.ICommand.Bitmap
         Get
-            ICommand_Bitmap = CObj(m_pBitmap)
+            If Not m_pBitmap Is Nothing Then
+                ICommand_Bitmap = m_pBitmap.GetHbitmap().ToInt32()
+            End If
         End Get
     End Property
 
@@ -154,7 +159,9 @@ Public Class clsSplit
 
     Private ReadOnly Property ITool_Cursor() As Integer Implements ESRI.ArcGIS.SystemUI.ITool.Cursor
         Get
-            ITool_Cursor = CObj(m_pMouseCur)
+            If Not m_pMouseCur Is Nothing Then
+                ITool_Cursor = m_pMouseCur.Handle.ToInt32()
+            End If
         End Get
     End Property
 
@@ -210,6 +217,7 @@ Public Class clsSplit
             ' workspace that holds the road feature class.
             pDataset = m_pExt.RoadLayer.FeatureClass
             pEditor.StartEditing(pDataset.Workspace)
+            m_bStartedEditor = True
         End If
 
         m_pSymbol = New SimpleMarkerSymbol
@@ -230,6 +238,7 @@ Public Class clsSplit
         If Not (m_pWksEdit.IsBeingEdited) Then
             ' True asks for an undo/redo-capable edit session on the workspace.
             m_pWksEdit.StartEditing(True)
+            m_bStartedEdit = True
         End If
         ' Changed features are added to this area so that only their extent is redrawn.
         m_pRefresh = New InvalidArea
@@ -256,16 +265,18 @@ eh:
         m_pSymbol = Nothing
 
 
-        'stop editing and save the changes
-        If Not m_pWksEdit Is Nothing Then
+        'stop the editing started in OnClick and save the changes
+        If m_bStartedEdit Then
             ' Stopping with True saves the edits rather than discarding them.
             m_pWksEdit.StopEditing(True)
         End If
         m_pWksEdit = Nothing
+        m_bStartedEdit = False
 
         m_pRefresh = Nothing
 
-        pEditor.StopEditing(True)
+        If m_bStartedEditor Then pEditor.StopEditing(True)
+        m_bStartedEditor = False
         pEditor = Nothing
 
         Return True
@@ -294,6 +305,8 @@ eh:
         Dim pPolyline As ESRI.ArcGIS.Geometry.IPolyline
         ' Declared with three slots (0 to 2), but only the first two halves are read.
         Dim pStuff(2) As ESRI.ArcGIS.Geometry.IPolyline
+        Dim bEditOp As Boolean
+        On Error GoTo eh
 
         ' Nothing happens until a mouse move has tracked and snapped a point.
         If Not m_pNewPoint Is Nothing Then
@@ -305,6 +318,7 @@ eh:
                 ' Wrapping both stores in one edit operation lets a single undo revert the whole
                 ' split.
                 m_pWksEdit.StartEditOperation()
+                bEditOp = True
                 pPolyline = pOldFeature.Shape
                 Call Util.CutPolylineAtPoint(pPolyline, m_pNewPoint, pStuff)
                 ' If either half is missing, the road stays unchanged, but the empty operation is
@@ -322,10 +336,19 @@ eh:
                     m_pRefresh.Add(pNewFeature)
                 End If
                 m_pWksEdit.StopEditOperation()
+                bEditOp = False
                 m_pRefresh.Invalidate(CShort(esriScreenCache.esriAllScreenCaches)) ' and refresh it 
             End If
         End If
 
+        Exit Sub
+eh:
+        ' An operation the error left open is stopped and undone, so the next split can start one.
+        If bEditOp Then
+            m_pWksEdit.StopEditOperation()
+            m_pWksEdit.UndoEditOperation()
+        End If
+        MsgBox("error in split: " + Str(Err.Number))
     End Sub
 
     Private Sub ITool_OnMouseMove(ByVal Button As Integer, ByVal Shift As Integer, ByVal X As Integer, ByVal Y As Integer) Implements ESRI.ArcGIS.SystemUI.ITool.OnMouseMove
