@@ -32,6 +32,7 @@ Public Class clsFlip
     Private m_pRefresh As IInvalidArea
     Private m_pNewPoint As IPoint
     Private m_pDisplay As IDisplay
+    Private m_bStartedEdit As Boolean
 
     <ComRegisterFunction()> _
     Public Shared Sub Reg(ByVal regKey As String)
@@ -169,6 +170,7 @@ Public Class clsFlip
         ' Turn on edit session if not already started
         If m_pWksEdit.IsBeingEdited = False Then
             m_pWksEdit.StartEditing(True)
+            m_bStartedEdit = True
         End If
 
         ' The invalid area collects the flipped features so that only they are redrawn.
@@ -196,17 +198,18 @@ errorHandler:
     End Sub
 
     ''' <summary>
-    ''' Saves and ends the edit session when the user switches tools, then drops the cached
-    ''' references. Returning True always allows deactivation.
+    ''' Saves and ends the edit session that OnClick started when the user switches tools, then
+    ''' drops the cached references. Returning True always allows deactivation.
     ''' </summary>
     Private Function ITool_Deactivate() As Boolean Implements ESRI.ArcGIS.SystemUI.ITool.Deactivate
         m_pDisplay = Nothing
         m_pFeatClass = Nothing
         m_pNewPoint = Nothing
-        If Not m_pWksEdit Is Nothing Then
+        If m_bStartedEdit Then
             m_pWksEdit.StopEditing(True)
         End If
         m_pWksEdit = Nothing
+        m_bStartedEdit = False
         m_pRefresh = Nothing
 
         Return True
@@ -233,6 +236,8 @@ errorHandler:
     ''' Only the left button acts, and the click is converted from screen to map coordinates.
     ''' </summary>
     Private Sub ITool_OnMouseDown(ByVal Button As Integer, ByVal Shift As Integer, ByVal X As Integer, ByVal Y As Integer) Implements ESRI.ArcGIS.SystemUI.ITool.OnMouseDown
+        On Error GoTo errorHandler
+        Dim bEditOp As Boolean
         If Button = VB6.MouseButtonConstants.LeftButton Then
             m_pNewPoint = m_pDisplay.DisplayTransformation.ToMapPoint(X, Y)
             If Not m_pNewPoint Is Nothing Then
@@ -245,6 +250,7 @@ errorHandler:
 
                     ' Each flip is its own edit operation, so undo reverses one click at a time.
                     m_pWksEdit.StartEditOperation()
+                    bEditOp = True
                     Dim pPolyline As IPolyline
                     pPolyline = pFeat.Shape
                     ' Reversing the vertex order swaps the line's from and to ends, which is what
@@ -252,6 +258,7 @@ errorHandler:
                     pPolyline.ReverseOrientation()
                     pFeat.Store()
                     m_pWksEdit.StopEditOperation()
+                    bEditOp = False
                     ' Adds the flipped feature to the invalid area and redraws it in every screen
                     ' cache.
                     m_pRefresh.Add(pFeat)
@@ -262,6 +269,15 @@ errorHandler:
 
             End If
         End If
+        Exit Sub
+
+errorHandler:
+        ' An operation the error left open is stopped and undone, so the next click can start one.
+        If bEditOp Then
+            m_pWksEdit.StopEditOperation()
+            m_pWksEdit.UndoEditOperation()
+        End If
+        MsgBox("error in flip: " & Err().Number)
     End Sub
 
     Private Sub ITool_OnMouseMove(ByVal Button As Integer, ByVal Shift As Integer, ByVal X As Integer, ByVal Y As Integer) Implements ESRI.ArcGIS.SystemUI.ITool.OnMouseMove
