@@ -94,9 +94,9 @@ Friend Class frmGradeField
         Dim lResult As Integer
         If bSetOnTop = True Then
             ' Makes the window stay above non-topmost windows, including the map.
-            lResult = SetWindowPos(hwnd, HWND_TOPMOST, 0, 0, 0, 0, SWP_NOSIZE)
+            lResult = SetWindowPos(hwnd, HWND_TOPMOST, 0, 0, 0, 0, SWP_NOMOVE Or SWP_NOSIZE)
         Else
-            lResult = SetWindowPos(hwnd, HWND_NOTOPMOST, 0, 0, 0, 0, SWP_NOSIZE)
+            lResult = SetWindowPos(hwnd, HWND_NOTOPMOST, 0, 0, 0, 0, SWP_NOMOVE Or SWP_NOSIZE)
         End If
     End Sub
 

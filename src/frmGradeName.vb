@@ -142,7 +142,7 @@ Friend Class frmGradeName
                     Me.LoadFields(.FeatureClass)
                 End With
 
-                If cboFields.Items.Count > -1 Then
+                If cboFields.Items.Count > 0 Then
                     Me.cboFields.SelectedIndex = 0
                 End If
             End If
