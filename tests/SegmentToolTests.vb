@@ -1,3 +1,4 @@
+Imports ESRI.ArcGIS.Editor
 Imports ESRI.ArcGIS.Geodatabase
 
 ''' <summary>Issue 7: the segment tools, run through the host after Road SetUp.</summary>
@@ -31,12 +32,13 @@ Public Class SegmentToolTests
         Return rows.Select(Function(r) CLng(r.Attributes("grade"))).OrderBy(Function(g) g).ToArray()
     End Function
 
-    Private Sub SetGrade(ByVal text As String)
+    Private Sub SetGrade(ByVal text As String, Optional ByVal messages As List(Of String) = Nothing)
         m_Host.Click("clsSegGrade")
         Mouse(345, 175)
         Dim box = Ui.Find(Of TextBox)(Application.OpenForms("frmGradeField"), "tboGradeField")
         Assert.Equal("5", box.Text)
         box.Text = text
+        If messages IsNot Nothing Then Ui.ExpectMessage(messages)
         Mouse(345, 175, 2)
     End Sub
 
@@ -48,6 +50,34 @@ Public Class SegmentToolTests
     <Fact> Public Sub SegmentGradeWritesNothingForText()
         SetGrade("steep")
         Assert.Equal({2L, 3L, 3L, 5L, 7L, 7L, 9L}, Grades(Roads()))
+    End Sub
+
+    ''' <summary>40000 is past the grade's Short range; the next grade is still saved.</summary>
+    <Fact> Public Sub SegmentGradeSavesAgainAfterAGradeOutOfRange()
+        Dim messages As New List(Of String)
+        SetGrade("40000", messages)
+        Assert.Equal({"error 6"}, messages)
+        Ui.Find(Of TextBox)(Application.OpenForms("frmGradeField"), "tboGradeField").Text = "9"
+        Mouse(345, 175, 2)
+        Assert.Equal({2L, 3L, 3L, 7L, 7L, 9L, 9L}, Grades(Roads()))
+    End Sub
+
+    ''' <summary>Stop while Segment grade is the current tool, then the host's Select button.</summary>
+    <Fact> Public Sub SegmentGradeLetsGoAfterTheExtensionStops()
+        m_Host.Click("clsSegGrade")
+        m_Host.Click("clsStop")
+        m_Host.App.SelectFeatures()
+    End Sub
+
+    ''' <summary>The user's own edit session, open before the tool is chosen, stays open after it.</summary>
+    <Theory, InlineData("clsSegGrade"), InlineData("clsNodeGrade"), InlineData("clsFlip"), InlineData("clsSplit"), InlineData("clsMerge")>
+    Public Sub SegmentToolsLeaveTheUsersEditSessionOpen(ByVal tool As String)
+        Dim edit As IWorkspaceEdit = CType(m_Host.Ext.RoadLayer.FeatureClass, IDataset).Workspace
+        CType(m_Host.App.FindExtensionByCLSID(New ESRI.ArcGIS.esriSystem.UID With {.Value = "esriEditor.editor"}), IEditor).StartEditing(edit)
+        m_Host.Click(tool)
+        m_Host.App.SelectFeatures()
+        Assert.True(edit.IsBeingEdited)
+        edit.StopEditing(False)
     End Sub
 
     ''' <summary>A's two pieces and E meet at E's lower end.</summary>
@@ -88,6 +118,24 @@ Public Class SegmentToolTests
         Dim ab = after.Single(Function(r) r.Geometry.Coordinates.Any(Function(c) c.Y = 105))
         Assert.Equal(1, ab.Geometry.NumGeometries)
         Assert.Equal(before.Where(Function(r) r.Geometry.Coordinates.Any(Function(c) c.X = 335)).Sum(Function(r) r.Geometry.Length), ab.Geometry.Length, 6)
+    End Sub
+
+    ''' <summary>
+    ''' After a merge at the node of A's pieces and E, right clicks step to the pair (1, 2); a press
+    ''' at B's start, where two roads meet, then takes their first pair.
+    ''' </summary>
+    <Fact> Public Sub MergeAfterSteppingPairsAtABiggerNode()
+        Dim before = TestData.Rows(m_Folder, "roads")
+        m_Host.Click("clsMerge")
+        Mouse(167, 249)
+        Dim messages As New List(Of String)
+        Ui.ExpectMessage(messages) : Ui.ExpectMessage(messages)
+        For i = 1 To 3
+            m_Host.App.MouseDown(2, 0, 0)
+        Next
+        Ui.AssertAllShown()
+        Mouse(333, 243)
+        Assert.Equal(before.Count - 2, Roads().Count)
     End Sub
 
     ''' <summary>A two-part road, and a road ending inside another, drawn after Road SetUp.</summary>
