@@ -277,8 +277,8 @@ L1:
     End Function
 
     ''' <summary>
-    ''' Adds up field lSedFieldIndex over every feature whose culvert field equals lCulvert. The
-    ''' result is 0 when none match and also after an error.
+    ''' Adds up field lSedFieldIndex over every feature whose culvert field equals lCulvert, skipping
+    ''' null values. The result is 0 when none match and also after an error.
     ''' </summary>
     Public Function SumUpSed(ByRef pFeatClass As ESRI.ArcGIS.Geodatabase.IFeatureClass, _
                              ByRef lSedFieldIndex As Integer, ByRef sCulFieldName As String, _
@@ -294,7 +294,7 @@ L1:
 7:
 8:      pElex = pFcs.NextFeature
 9:      While Not (pElex Is Nothing)
-10:         dSum = dSum + pElex.Value(lSedFieldIndex)
+10:         If Not IsDBNull(pElex.Value(lSedFieldIndex)) Then dSum = dSum + pElex.Value(lSedFieldIndex)
 11:         pElex = pFcs.NextFeature
 12:
         End While

@@ -25,6 +25,7 @@ Public Class clsFlip
 
     Private m_pApp As IApplication
     Private m_pBitmap As System.Drawing.Bitmap
+    Private m_hBitmap As Integer
     Private m_pExt As clsExt
 
     Private m_pFeatClass As IFeatureClass
@@ -58,15 +59,16 @@ Public Class clsFlip
         m_pApp = Nothing
     End Sub
     ''' <summary>
-    ''' Returns 0 when the bitmap resource failed to load. Each call creates a new GDI bitmap
-    ''' handle.
+    ''' Returns 0 when the bitmap resource failed to load. The GDI bitmap handle is made on the
+    ''' first call and returned again on every later one.
     ''' </summary>
     Private ReadOnly Property ICommand_Bitmap() As Integer Implements ESRI.ArcGIS.SystemUI.ICommand.Bitmap
         Get
             If m_pBitmap Is Nothing Then
                 Return 0
             End If
-            Return m_pBitmap.GetHbitmap().ToInt32()
+            If m_hBitmap = 0 Then m_hBitmap = m_pBitmap.GetHbitmap().ToInt32()
+            Return m_hBitmap
 
         End Get
     End Property

@@ -63,6 +63,7 @@ ErrHandler: HandleError(True, "Class_Terminate " & c_ModuleFileName & " " & GetE
   Private m_pSedModel As Sediment.ISedimentModel
   Private m_pApp As ESRI.ArcGIS.Framework.IApplication   'Ref to ArcMap application
   Private m_pBitmap As System.Drawing.Bitmap
+  Private m_hBitmap As Integer
   Private m_pMouseCur As System.Drawing.Icon
   Private m_pExt As clsExt
   Private m_pWksEdit As IWorkspaceEdit
@@ -110,7 +111,8 @@ ErrHandler: HandleError(True, "Class_Terminate " & c_ModuleFileName & " " & GetE
   Private ReadOnly Property ICommand_Bitmap() As Integer Implements ESRI.ArcGIS.SystemUI.ICommand.Bitmap
     Get
       On Error GoTo ErrHandler
-59:   Return CInt(CObj(m_pBitmap))
+59:   If m_hBitmap = 0 Then m_hBitmap = m_pBitmap.GetHbitmap().ToInt32()
+      Return m_hBitmap
 ErrHandler: HandleError(True, "ICommand_Bitmap " & c_ModuleFileName & " " & GetErrorLineNumberString(Erl), Err.Number, Err.Source, Err.Description, 4, 0, 0, 0, 0)
     End Get
   End Property

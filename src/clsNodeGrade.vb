@@ -31,6 +31,7 @@ Imports ESRI.ArcGIS.Editor
 
     Private m_pApp As IApplication
     Private m_pBitmap As System.Drawing.Bitmap
+    Private m_hBitmap As Integer
     Private m_pMouseCur As System.Drawing.Icon
     Private m_pExt As clsExt
     Private m_pFeatClass As IFeatureClass
@@ -94,7 +95,8 @@ Imports ESRI.ArcGIS.Editor
     Private ReadOnly Property Bitmap() As Integer Implements ESRI.ArcGIS.SystemUI.ICommand.Bitmap
         Get
             If Not m_pBitmap Is Nothing Then
-                Bitmap = m_pBitmap.GetHbitmap().ToInt32()
+                If m_hBitmap = 0 Then m_hBitmap = m_pBitmap.GetHbitmap().ToInt32()
+                Bitmap = m_hBitmap
             End If
         End Get
     End Property

@@ -32,6 +32,7 @@ Public Class clsRmvCulv
     Private m_pRoadLayer As IFeatureLayer
     Private m_pCulvLayer As IFeatureLayer
     Private m_pBitmap As System.Drawing.Bitmap
+    Private m_hBitmap As Integer
     Private m_pWksEdit As IWorkspaceEdit
     Private m_pRefresh As IInvalidArea
     Private m_pDisplay As IDisplay
@@ -88,7 +89,8 @@ L0:
         Get
             On Error GoTo L0
 
-            ICommand_Bitmap = CInt(CObj(m_pBitmap))
+            If m_hBitmap = 0 Then m_hBitmap = m_pBitmap.GetHbitmap().ToInt32()
+            ICommand_Bitmap = m_hBitmap
             Exit Property
 L0:
             HandleError(True, "ICommand_Bitmap " & c_ModuleFileName & " " & GetErrorLineNumberString(Erl), Err.Number, Err.Source, Err.Description, 4, 0, 0, 0, 0)
@@ -560,10 +562,12 @@ L0:
 
         Exit Sub
 L0:
-        ' Closing and then undoing the operation rolls back any part of this click's changes
+        ' Closing and then undoing an open operation rolls back any part of this click's changes
         ' already made.
-        m_pWksEdit.StopEditOperation()
-        m_pWksEdit.UndoEditOperation()
+        If CType(m_pWksEdit, IWorkspaceEdit2).IsInEditOperation Then
+            m_pWksEdit.StopEditOperation()
+            m_pWksEdit.UndoEditOperation()
+        End If
         HandleError(True, "ITool_OnMouseDown " & c_ModuleFileName & " " & GetErrorLineNumberString(Erl), Err.Number, Err.Source, Err.Description, 4, 0, 0, 0, 0)
     End Sub
 

@@ -17,6 +17,7 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
     Private WithEvents m_pExt As clsExt
     Private m_pApp As IApplication
     Private m_pBitmap As System.Drawing.Bitmap
+    Private m_hBitmap As Integer
     Private m_pFeatClass As IFeatureClass
     Private m_pWksEdit As IWorkspaceEdit
     Private m_pRefresh As ESRI.ArcGIS.Geodatabase.IInvalidArea
@@ -61,7 +62,8 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
     ReadOnly Property ICommand_Bitmap() As Integer Implements ESRI.ArcGIS.SystemUI.ICommand.Bitmap
         Get
             If Not m_pBitmap Is Nothing Then
-                ICommand_Bitmap = m_pBitmap.GetHbitmap().ToInt32()
+                If m_hBitmap = 0 Then m_hBitmap = m_pBitmap.GetHbitmap().ToInt32()
+                ICommand_Bitmap = m_hBitmap
             End If
         End Get
     End Property

@@ -243,6 +243,7 @@ L0:
 160:    pGradeFrm.ShowDialog()
 162:    bCompleted = pGradeFrm.CompletedOK
 163:    bOverride = pGradeFrm.OverrideValues
+        pGradeFrm.Dispose()
 164:    pGradeFrm = Nothing
         ' Nothing is changed when the dialog is not completed.
         If Not bCompleted Then Exit Sub

@@ -37,6 +37,7 @@ Public Class clsSplit
 
     Dim m_pApp As IApplication
     Dim m_pBitmap As Bitmap
+    Dim m_hBitmap As Integer
     Dim m_pMouseCur As System.Drawing.Icon
     Dim m_pExt As clsExt
 
@@ -82,7 +83,8 @@ Public Class clsSplit
     Private ReadOnly Property ICommand_Bitmap() As Integer Implements ESRI.ArcGIS.SystemUI.ICommand.Bitmap
         Get
             If Not m_pBitmap Is Nothing Then
-                ICommand_Bitmap = m_pBitmap.GetHbitmap().ToInt32()
+                If m_hBitmap = 0 Then m_hBitmap = m_pBitmap.GetHbitmap().ToInt32()
+                ICommand_Bitmap = m_hBitmap
             End If
         End Get
     End Property
