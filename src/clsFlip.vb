@@ -182,7 +182,7 @@ Public Class clsFlip
         Exit Sub
 
 errorHandler:
-        MsgBox("error in create flip cmd: " & Err().Number)
+        MsgBox("error in create flip cmd: " & Err.Number)
 
     End Sub
 
@@ -279,7 +279,7 @@ errorHandler:
             m_pWksEdit.StopEditOperation()
             m_pWksEdit.UndoEditOperation()
         End If
-        MsgBox("error in flip: " & Err().Number)
+        MsgBox("error in flip: " & Err.Number)
     End Sub
 
     Private Sub ITool_OnMouseMove(ByVal Button As Integer, ByVal Shift As Integer, ByVal X As Integer, ByVal Y As Integer) Implements ESRI.ArcGIS.SystemUI.ITool.OnMouseMove

@@ -178,9 +178,7 @@ Imports ESRI.ArcGIS.Editor
         snapenv.ClearSnapAgents()
         snapenv.AddSnapAgent(m_pSnapAgent)
         snapenv.SnapTolerance = 100
-        Dim unit1 As esriSnapToleranceUnits
-        unit1 = esriSnapToleranceUnits.esriSnapTolerancePixels
-        snapenv.SnapToleranceUnits = unit1
+        snapenv.SnapToleranceUnits = esriSnapToleranceUnits.esriSnapTolerancePixels
 
         ' An existing edit session is reused; one is started only from the not-editing state.
         If pEditor.EditState = esriEditState.esriStateEditing Then
@@ -200,7 +198,7 @@ Imports ESRI.ArcGIS.Editor
 
         Dim pColor As IColor
         pColor = New RgbColor
-        pColor.RGB = System.Convert.ToSingle(RGB(0, 0, 0))
+        pColor.RGB = RGB(0, 0, 0)
         pMkrSymbol.Color = pColor
         pMkrSymbol.Size = 8
         Dim pDS As IDataset
@@ -277,7 +275,7 @@ ErrorHandler:
         On Error GoTo ErrorHandler
         ' A left press gathers the features at the snapped marker and advances the pair, which the
         ' matching left release then merges.
-        If Button = 1 Then ' left mouse button down
+        If Button = VB6.MouseButtonConstants.LeftButton Then
             If Not (m_pNewPoint Is Nothing) Then ' is mouse in a map view
                 m_pFeatures = FindAllFeaturesXPoint(m_pFeatClass, m_pNewPoint)
                 m_pFeatSel.Clear()
@@ -317,8 +315,8 @@ ErrorHandler:
         On Error GoTo ErrorHandler
         Dim bEditOp As Boolean
         ' Merges only two distinct features whose slots are still filled.
-        If Button = 1 Then
-            If Not (e1 = e2) AndAlso Not (m_pFeatures(e1) Is Nothing) AndAlso _
+        If Button = VB6.MouseButtonConstants.LeftButton Then
+            If e1 <> e2 AndAlso Not (m_pFeatures(e1) Is Nothing) AndAlso _
                 Not (m_pFeatures(e2) Is Nothing) Then
                 ' The merge is one edit operation, so one undo reverses it.
                 m_pWksEdit.StartEditOperation()

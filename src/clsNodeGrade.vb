@@ -185,9 +185,7 @@ Imports ESRI.ArcGIS.Editor
         snapenv.ClearSnapAgents()
         snapenv.AddSnapAgent(m_pSnapAgent)
         snapenv.SnapTolerance = 100
-        Dim unit1 As esriSnapToleranceUnits
-        unit1 = esriSnapToleranceUnits.esriSnapTolerancePixels
-        snapenv.SnapToleranceUnits = unit1
+        snapenv.SnapToleranceUnits = esriSnapToleranceUnits.esriSnapTolerancePixels
 
         ' Editing is started only from the not-editing state; an existing session is reused.
         If pEditor.EditState = esriEditState.esriStateEditing Then
@@ -208,7 +206,7 @@ Imports ESRI.ArcGIS.Editor
 
         Dim pColor As IColor
         pColor = New RgbColor
-        pColor.RGB = System.Convert.ToSingle(RGB(0, 0, 0))
+        pColor.RGB = RGB(0, 0, 0)
         pMkrSymbol.Color = pColor
         pMkrSymbol.Size = 8
 
@@ -292,7 +290,7 @@ ErrorHandler:
             bEditOp = True
             ' The left button raises the grade by one and any other button lowers it, e.g. a
             ' stored grade of 6 becomes 7 or 5 on every segment meeting at the node.
-            If Button = 1 Then
+            If Button = VB6.MouseButtonConstants.LeftButton Then
                 AdjustGrade(1)
             Else
                 AdjustGrade(-1)

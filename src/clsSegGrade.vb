@@ -237,7 +237,7 @@ Sub_Err:
         ' Any button other than the left one stores the grade. It does so only when a road is
         ' selected and the form holds a number; otherwise the click does nothing and the selection
         ' stays.
-        If Button <> 1 Then
+        If Button <> VB6.MouseButtonConstants.LeftButton Then
             If Not m_pFeature Is Nothing Then
                 If IsNumeric(m_frmGF.GradeValue) Then
                     ' The edit operation makes the grade change a single undoable step. It is

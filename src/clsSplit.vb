@@ -306,7 +306,7 @@ eh:
         Dim pOldFeature As ESRI.ArcGIS.Geodatabase.IFeature
         Dim pPolyline As ESRI.ArcGIS.Geometry.IPolyline
         ' Declared with three slots (0 to 2), but only the first two halves are read.
-        Dim pStuff(2) As ESRI.ArcGIS.Geometry.IPolyline
+        Dim pHalves(2) As ESRI.ArcGIS.Geometry.IPolyline
         Dim bEditOp As Boolean
         On Error GoTo eh
 
@@ -322,16 +322,16 @@ eh:
                 m_pWksEdit.StartEditOperation()
                 bEditOp = True
                 pPolyline = pOldFeature.Shape
-                Call Util.CutPolylineAtPoint(pPolyline, m_pNewPoint, pStuff)
+                Call Util.CutPolylineAtPoint(pPolyline, m_pNewPoint, pHalves)
                 ' If either half is missing, the road stays unchanged, but the empty operation is
                 ' still closed.
-                If Not (pStuff(0) Is Nothing) And Not (pStuff(1) Is Nothing) Then
+                If Not (pHalves(0) Is Nothing) And Not (pHalves(1) Is Nothing) Then
 
                     pNewFeature = m_pFeatClass.CreateFeature
                     Util.CopyAllAtributes(pOldFeature, pNewFeature)
                     ' The old feature keeps the first half and the new feature takes the second.
-                    pOldFeature.Shape = pStuff(0)
-                    pNewFeature.Shape = pStuff(1)
+                    pOldFeature.Shape = pHalves(0)
+                    pNewFeature.Shape = pHalves(1)
                     pOldFeature.Store()
                     pNewFeature.Store()
                     m_pRefresh.Add(pOldFeature) ' add the feature to invalid area 
@@ -339,7 +339,7 @@ eh:
                 End If
                 m_pWksEdit.StopEditOperation()
                 bEditOp = False
-                m_pRefresh.Invalidate(CShort(esriScreenCache.esriAllScreenCaches)) ' and refresh it 
+                m_pRefresh.Invalidate(esriScreenCache.esriAllScreenCaches) ' and refresh it 
             End If
         End If
 
@@ -383,7 +383,7 @@ eh:
 
 
         If Not pPoint Is Nothing Then
-1:          m_pDisplay.StartDrawing(m_pDisplay.hDC, CShort(ESRI.ArcGIS.Display.esriScreenCache.esriNoScreenCache))
+1:          m_pDisplay.StartDrawing(m_pDisplay.hDC, ESRI.ArcGIS.Display.esriScreenCache.esriNoScreenCache)
 2:          m_pSymbol.SetupDC(m_pDisplay.hDC, m_pDisplay.DisplayTransformation)
 3:          m_pSnapAgent.Snap(Nothing, pPoint, 100)
 4:          m_pSymbol.Draw(pPoint)
