@@ -230,7 +230,7 @@ errHandler:
         m_pSymbol.ROP2 = esriRasterOpCode.esriROPNotXOrPen
         pMarkerSymbol = m_pSymbol
         pColor = New RgbColor
-        pColor.RGB = System.Convert.ToSingle(RGB(0, 0, 0))
+        pColor.RGB = RGB(0, 0, 0)
         pMarkerSymbol.Color = pColor
         pMarkerSymbol.Size = 8
         pDataset = m_pRoadLayer.FeatureClass
@@ -519,7 +519,7 @@ errHandler:
                 End If
 
 66:             m_pWksEdit.StopEditOperation()
-67:             m_pRefresh.Invalidate(CInt(esriScreenCache.esriAllScreenCaches))
+67:             m_pRefresh.Invalidate(esriScreenCache.esriAllScreenCaches)
 
 68:             m_pExt.ShowTotalSed(Util.SumValuesOnField((m_pCulvLayer.FeatureClass), lCulSed))
             End If  'is nothing

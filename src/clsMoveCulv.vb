@@ -268,7 +268,7 @@ ErrHandler: HandleError(True, "ITool_Cursor " & c_ModuleFileName & " " & GetErro
 
     Dim pColor As IColor
 200: pColor = New RgbColor
-201: pColor.RGB = System.Convert.ToSingle(RGB(0, 0, 0))
+201: pColor.RGB = RGB(0, 0, 0)
 
 202: SimpleMarkerSym.Color = pColor
 203: SimpleMarkerSym.Size = 8
@@ -434,7 +434,7 @@ ERR_MOUSEDOWN:
         End If
       End If
 
-352: If (Button = 0) Or (Button = 1 And m_bOnCulvert = True) Then
+352: If (Button = 0) Or (Button = MouseButtonConstants.LeftButton And m_bOnCulvert = True) Then
       'Clean the last symbol (it will both of the lt prev symbol and pnewPoint)
 353:   DrawSymbol(m_pNewPoint)
 

@@ -240,7 +240,7 @@ L0:
 
         ' With the not-xor pen a black colour inverts the pixels beneath, so the mark shows on any
         ' background.
-        pColor.RGB = CType(System.Convert.ToSingle(RGB(0, 0, 0)), Integer)
+        pColor.RGB = RGB(0, 0, 0)
         pMarkerSym.Color = pColor
         pMarkerSym.Size = 8
 
