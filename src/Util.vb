@@ -477,7 +477,7 @@ Herr:
 247:    ReDim pFeatures(0)
         ' Slot 0 is always filled, with Nothing when no feature intersects the point, so callers
         ' must test element 0 before using it.
-        iIdx = CShort(0)
+        iIdx = 0
 248:    pFeat = pFeatCur.NextFeature
 249:    pFeatures(0) = pFeat
 250:    pFeat = pFeatCur.NextFeature
@@ -557,11 +557,9 @@ Herr:
         MergePolylines = pTopoOp.Union(pAppendice)
     End Function
     Public Function FindFeatureNearPoint(ByRef pFeatClass As IFeatureClass, ByRef pPoint As IPoint, ByRef dtolerance As Double) As IFeature
-        Dim pGeom As IGeometry
         Dim pFeatCur As IFeatureCursor
-        pGeom = pPoint.Envelope
         Dim pQueryEnvelope As IEnvelope
-        pQueryEnvelope = pGeom.Envelope
+        pQueryEnvelope = pPoint.Envelope
         pQueryEnvelope.Expand(1, 1, False)
         ' Same box as in FindAllFeaturesNearPoint, plus or minus dtolerance around the point. The
         ' feature returned is the first one the cursor yields, which is not necessarily the
@@ -577,7 +575,7 @@ Herr:
         pSpatialFilter = Nothing
         pQueryEnvelope = Nothing
     End Function
-    Public Function ExistsField(ByRef pFClass As IFeatureClass, ByRef sName As String) As Boolean
+    Public Function IsFieldMissing(ByRef pFClass As IFeatureClass, ByRef sName As String) As Boolean
         'returns false if the field is found in the table
         Dim pFields As IFields
         Dim j As Short
@@ -587,13 +585,13 @@ Herr:
             pFields = pFClass.Fields
             For j = 0 To pFields.FieldCount - 1
                 If StrComp(sName, pFields.Field(j).Name) = 0 Then
-                    ExistsField = False
+                    IsFieldMissing = False
                     Exit Function
                 End If
             Next j
             pFields = Nothing
         End If
-        ExistsField = True
+        IsFieldMissing = True
     End Function
     Public Function AddField(ByRef pFClass As IFeatureClass, ByRef sName As String, ByRef fType As ESRI.ArcGIS.Geodatabase.esriFieldType) As Boolean
         Dim pFieldEdit As IFieldEdit

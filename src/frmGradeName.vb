@@ -79,13 +79,12 @@ Friend Class frmGradeName
     Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
 
         Dim bExists As Boolean = False
-        Dim eBttn As MsgBoxResult
 
         Dim name As String
         Dim eType As esriFieldType
-        Dim pFclass As IFeatureClass
+        Dim pFClass As IFeatureClass
         Dim pFLayer As IFeatureLayer
-        Dim bFieldFound As Boolean
+        Dim bFieldMissing As Boolean
         Dim bAdded As Boolean
 
         ' Only the Use Existing path sets bExists. The Create New path falls through to add the
@@ -100,11 +99,11 @@ Friend Class frmGradeName
             pFLayer = m_pExt.RoadLayer
             pFClass = pFLayer.FeatureClass
 
-            bFieldFound = Util.ExistsField(pFClass, name)
+            bFieldMissing = Util.IsFieldMissing(pFClass, name)
             pFLayer.FeatureClass = pFClass
 
-            If bFieldFound = False Then
-                eBttn = MsgBox("Field " & name & " already exists!", MsgBoxStyle.OkOnly)
+            If bFieldMissing = False Then
+                MsgBox("Field " & name & " already exists!", MsgBoxStyle.OkOnly)
                 Exit Sub
             End If
         End If
@@ -192,8 +191,7 @@ Friend Class frmGradeName
         Get
             ' While Create New is chosen the box is disabled, so this always reports True.
             If Me.ckOverride.Enabled Then
-                ' CheckState 1 is Checked.
-                If Me.ckOverride.CheckState = 1 Then
+                If Me.ckOverride.CheckState = CheckState.Checked Then
                     OverrideValues = True
                 Else
                     OverrideValues = False
@@ -212,12 +210,12 @@ Friend Class frmGradeName
 
         If Not pFClass Is Nothing Then
             Dim pFields As IFields
-            Dim aa As Short
+            Dim i As Short
 
             pFields = pFClass.Fields
-            For aa = 0 To pFields.FieldCount - 1
-                cboFields.Items.Add(pFields.Field(aa).Name)
-            Next aa
+            For i = 0 To pFields.FieldCount - 1
+                cboFields.Items.Add(pFields.Field(i).Name)
+            Next i
 
             pFields = Nothing
         End If
