@@ -10,26 +10,26 @@ Module EnforceFnct
         Dim i As Short
         Dim pFcs As ESRI.ArcGIS.Geodatabase.IFeatureCursor
         pFcs = pFeatClass.Search(Nothing, False)
-        Dim pElexOriginal, pElexNew As ESRI.ArcGIS.Geodatabase.IFeature
+        Dim pElexOriginal As ESRI.ArcGIS.Geodatabase.IFeature
         pElexOriginal = pFcs.NextFeature
         Dim pGcl As ESRI.ArcGIS.Geometry.IGeometryCollection
-        Dim pGceNew As ESRI.ArcGIS.Geodatabase.IFeature
-        Dim pGln As ESRI.ArcGIS.Geometry.IPolyline
-        Dim pGnl As ESRI.ArcGIS.Geometry.IPolyline
+        Dim pFtrNew As ESRI.ArcGIS.Geodatabase.IFeature
+        Dim pLine As ESRI.ArcGIS.Geometry.IPolyline
+        Dim pNewLine As ESRI.ArcGIS.Geometry.IPolyline
         Dim pNcl As ESRI.ArcGIS.Geometry.IGeometryCollection
         While Not (pElexOriginal Is Nothing)
-            pGln = pElexOriginal.Shape
-            pGcl = pGln
+            pLine = pElexOriginal.Shape
+            pGcl = pLine
             If pGcl.GeometryCount > 1 Then
                 ' found multi part
                 For i = 0 To pGcl.GeometryCount - 1
-                    pGnl = New ESRI.ArcGIS.Geometry.PolylineClass
-                    pNcl = pGnl
+                    pNewLine = New ESRI.ArcGIS.Geometry.PolylineClass
+                    pNcl = pNewLine
                     pNcl.AddGeometry(pGcl.Geometry(i))
-                    pGceNew = pFeatClass.CreateFeature
-                    CopyAllAtributes(pElexOriginal, pGceNew)
-                    pGceNew.Shape = pGnl
-                    pGceNew.Store()
+                    pFtrNew = pFeatClass.CreateFeature
+                    CopyAllAtributes(pElexOriginal, pFtrNew)
+                    pFtrNew.Shape = pNewLine
+                    pFtrNew.Store()
                 Next i
                 pElexOriginal.Delete()
             End If
@@ -37,10 +37,10 @@ Module EnforceFnct
         End While
         pFcs = Nothing
         pElexOriginal = Nothing
-        pGln = Nothing
+        pLine = Nothing
         pGcl = Nothing
-        pGceNew = Nothing
-        pGnl = Nothing
+        pFtrNew = Nothing
+        pNewLine = Nothing
         pNcl = Nothing
         Exit Sub
 L0:

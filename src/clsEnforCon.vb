@@ -58,7 +58,7 @@ Public Class clsEnforCon
     ''' Returns 0 when the resource bitmap failed to load. The GDI bitmap handle is made on the
     ''' first call and returned again on every later one.
     ''' </summary>
-    Private ReadOnly Property ebmap() As Integer Implements ESRI.ArcGIS.SystemUI.ICommand.Bitmap
+    Private ReadOnly Property bitmap() As Integer Implements ESRI.ArcGIS.SystemUI.ICommand.Bitmap
         Get
             If m_pBitmap Is Nothing Then
                 Return 0

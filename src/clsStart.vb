@@ -160,7 +160,7 @@ Public Class clsStart
         ' layer raises an error here.
         pDEMLayer = GetLayer(sDEMName)
 
-        If iCopy = 1 Then
+        If iCopy = CheckState.Checked Then
 
 
         End If
