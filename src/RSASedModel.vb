@@ -303,12 +303,12 @@ L0:
         HandleError(True, c_sEventName & " " & c_sModuleFileName & " " & GetErrorLineNumberString(Erl), Err.Number, Err.Source, Err.Description, 4, 0, 0, 0, 0)
     End Sub
 
-    Private Property ISedimentModel_State() As ESRI.ArcGIS.esriSystem.esriExtensionState Implements ESRI.ArcGIS.esriSystem.IExtensionConfig.State
+    Private Property IExtensionConfig_State() As ESRI.ArcGIS.esriSystem.esriExtensionState Implements ESRI.ArcGIS.esriSystem.IExtensionConfig.State
         Get
             On Error GoTo L0
             Const c_sEventName As String = "IExtensionConfig_State"
             
-            ISedimentModel_State = m_pExtState
+            IExtensionConfig_State = m_pExtState
 Exit Property
 L0:
             HandleError(True, c_sEventName & " " & c_sModuleFileName & " " & GetErrorLineNumberString(Erl), Err.Number, Err.Source, Err.Description, 4, 0, 0, 0, 0)
@@ -323,12 +323,12 @@ L0:
             HandleError(True, c_sEventName & " " & c_sModuleFileName & " " & GetErrorLineNumberString(Erl), Err.Number, Err.Source, Err.Description, 4, 0, 0, 0, 0)
         End Set
     End Property
-    Private ReadOnly Property ISedimentModel_Name() As String Implements ESRI.ArcGIS.esriSystem.IExtension.Name
+    Private ReadOnly Property IExtension_Name() As String Implements ESRI.ArcGIS.esriSystem.IExtension.Name
         Get
             On Error GoTo L0
             Const c_sEventName As String = "IExtension_Name"
 
-            ISedimentModel_Name = "RSA Sediment Modeler"
+            IExtension_Name = "RSA Sediment Modeler"
 Exit Property
 L0:
             HandleError(True, c_sEventName & " " & c_sModuleFileName & " " & GetErrorLineNumberString(Erl), Err.Number, Err.Source, Err.Description, 4, 0, 0, 0, 0)
@@ -359,7 +359,7 @@ L0:
         End Get
     End Property
 
-    Private Sub ISedimentModel_Shutdown() Implements ESRI.ArcGIS.esriSystem.IExtension.Shutdown
+    Private Sub IExtension_Shutdown() Implements ESRI.ArcGIS.esriSystem.IExtension.Shutdown
         On Error GoTo L0
         Const c_sEventName As String = "IExtension_Shutdown"
 
@@ -375,7 +375,7 @@ L0:
     ''' initializationData is the ArcMap application. The document is kept because later steps need
     ''' its focus map for map units and for adding layers.
     ''' </summary>
-    Private Sub ISedimentModel_Startup(ByRef initializationData As Object) Implements ESRI.ArcGIS.esriSystem.IExtension.Startup
+    Private Sub IExtension_Startup(ByRef initializationData As Object) Implements ESRI.ArcGIS.esriSystem.IExtension.Startup
         On Error GoTo L0
         Const c_sEventName As String = "IExtension_Startup"
 
@@ -497,10 +497,10 @@ L0:
         Dim dTermFfill As Double
         Dim dFfillWidth As Double
         Dim dRoadWidth As Double
-        Dim dRosdMdepArea As Double
-        Dim dFillcutSlope As Double
+        Dim dRoadArea As Double
+        Dim dFillArea As Double
         Dim iErosRate As Short
-        Dim iCorrErate As Short
+        Dim iCover As Short
         Dim dCoverFactor As Double
         Dim dGradeFactor As Double
         Dim iAge As Short
@@ -517,10 +517,10 @@ L0:
         iErosRate = BasicErosionRate(iAge)
 
         'get fillslope cover
-        iCorrErate = GetIntegerFieldValue(pRoadSegment, m_lBankVegFI, m_iDefaultCover)
+        iCover = GetIntegerFieldValue(pRoadSegment, m_lBankVegFI, m_iDefaultCover)
 
         'compute cover correction factor
-        dCoverFactor = CoverCorrectionFactor(iCorrErate, iAge)
+        dCoverFactor = CoverCorrectionFactor(iCover, iAge)
 
         'get road surface factor
 
@@ -551,13 +551,13 @@ L0:
         dFfillWidth = CutSlopeWidth(pRoadSegment, dRoadWidth)
 
         'compute surface area of road and cut slope respectively
-        dRosdMdepArea = (dLen * dRoadWidth) * ConvertToAcre(m_pDoc.FocusMap.MapUnits)
+        dRoadArea = (dLen * dRoadWidth) * ConvertToAcre(m_pDoc.FocusMap.MapUnits)
         ' CutSlopeWidth reads mean slope from m_pZonalBuffers, so ComputeMeanTerrainSlope must
         ' have run for this road class first.
-        dFillcutSlope = (dLen * dFfillWidth) * ConvertToAcre(m_pDoc.FocusMap.MapUnits)
+        dFillArea = (dLen * dFfillWidth) * ConvertToAcre(m_pDoc.FocusMap.MapUnits)
 
         'compute total sediment production
-        GetSedimentProduction = dTermRoad * dRosdMdepArea + dTermFfill * dFillcutSlope
+        GetSedimentProduction = dTermRoad * dRoadArea + dTermFfill * dFillArea
         Exit Function
 L0:
         MsgBox("RSA SedModel -- error in GetSedimentProduction" & vbLf & Err.Number)
@@ -576,7 +576,7 @@ L0:
         'dDistToStream is in Map units
         Dim dReturn As Double
 
-        dReturn = 1.0362 * System.Math.Exp(-100 * dDistToStream / CDbl(32.88 * m_iMaxDelDist)) - 0.0555
+        dReturn = 1.0362 * System.Math.Exp(-100 * dDistToStream / (32.88 * m_iMaxDelDist)) - 0.0555
         If dReturn < 0.001 Then
             CalcDelPot = 0
         Else
