@@ -89,21 +89,21 @@ errorhandler:
 
         Dim pZonalMean As IZonalOp
         pZonalMean = New RasterZonalOp
-        Dim bWorkspace2 As IWorkspace
-        Dim bEnv2 As IRasterAnalysisEnvironment
-        Dim fcDesc2 As IFeatureClassDescriptor
+        Dim pWorkspace As IWorkspace
+        Dim pEnv As IRasterAnalysisEnvironment
+        Dim pFCDesc As IFeatureClassDescriptor
         Dim pGeoDS As IGeoDataset = pFeatClass
-        Dim zoneField2 As String = "Id"
+        Dim sZoneField As String = "Id"
 
-        fcDesc2 = New FeatureClassDescriptor()
-        fcDesc2.Create(pGeoDS, Nothing, zoneField2)
+        pFCDesc = New FeatureClassDescriptor()
+        pFCDesc.Create(pGeoDS, Nothing, sZoneField)
         ' The descriptor lets the buffer class act as the zone dataset, keyed by its Id field.
-        pGeoDS = fcDesc2
+        pGeoDS = pFCDesc
 
-        bEnv2 = pZonalMean
+        pEnv = pZonalMean
         Dim pWSF As IWorkspaceFactory
         pWSF = New RasterWorkspaceFactory
-        bEnv2.OutWorkspace = bWorkspace2
+        pEnv.OutWorkspace = pWorkspace
 
         Dim pZonalMeanTable As ITable
         ' True ignores NoData, so cells without slope are left out of each buffer's MEAN.
@@ -178,12 +178,12 @@ errorHandler:
         ' be set on the operator before it runs.
         SetSpatialAnalysisSettings(pRasEnv, GetSpatialAnalystSettings(pApp), pRasterProps)
 
-        Dim pSlopeRaster, pSlopeGrid As IRaster
+        Dim pElevRaster, pSlopeGrid As IRaster
         Dim pSlopeGeoDS As IGeoDataset
-        pSlopeRaster = pDEMRaster.Raster
+        pElevRaster = pDEMRaster.Raster
         ' Percent rise is rise over run times 100, so 5 m of rise over 100 m is 5, and 45 degrees
         ' is 100.
-        pSlopeGrid = pSurfaceOp.Slope(pSlopeRaster, esriGeoAnalysisSlopeEnum.esriGeoAnalysisSlopePercentrise)
+        pSlopeGrid = pSurfaceOp.Slope(pElevRaster, esriGeoAnalysisSlopeEnum.esriGeoAnalysisSlopePercentrise)
         pSlopeGeoDS = pSlopeGrid
         Return pSlopeGeoDS
 

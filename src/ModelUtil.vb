@@ -70,7 +70,7 @@ ErrorHandler:
         Dim pRasterDataset As ESRI.ArcGIS.Geodatabase.IRasterDataset
         pRasterDataset = pRasWorkspace.OpenRasterDataset(pDataset.Name)
 
-        GetRasterDataset = CType(pRasterDataset, ESRI.ArcGIS.Geodatabase.IRasterDataset)
+        GetRasterDataset = pRasterDataset
 
         pDataset = Nothing
         pWorkspace = Nothing
