@@ -37,7 +37,7 @@ Public Class clsRunAnalysis
 
 	''' <summary>
 	''' Filled in OnClick by Util.GetFieldIndexes. The slots used here are road 10 (sediment
-	''' production) and culvert 0 (delivery field passed to SumUpSed), 2 (the multiplier that is
+	''' production) and culvert 0 (the culvert id passed to SumUpSed), 2 (the multiplier that is
 	''' either kept at 1 or overwritten) and 3 (delivered sediment).
 	''' </summary>
 	Private m_lRoadFieldInd() As Integer
@@ -312,7 +312,7 @@ Err.Number, Err.Source, Err.Description, _
 57:     If Not bResult Then m_pWksEdit.StopEditing(False) : Exit Sub
 
         'refresh
-58:     m_pRefresh.Invalidate(-2)
+58:     m_pRefresh.Invalidate(ESRI.ArcGIS.Display.esriScreenCache.esriAllScreenCaches)
 
 59:     m_pWksEdit.StopEditing(True)
 
@@ -336,12 +336,12 @@ Err.Number, Err.Source, Err.Description, _
     ''' </summary>
     Private Function SetCulSed() As Boolean
 		On Error GoTo errorHandler
-		'get a reference to sed deliv field
-		Dim iSedDelivFld As Integer = m_lCulFieldInd(0)
+		'get a reference to the culvert id field
+		Dim iCulIdFld As Integer = m_lCulFieldInd(0)
 		' The same road field that SetSedProd fills, so this must run after it.
 		Dim iRoadSedFld As Integer = m_lRoadFieldInd(10)
 		Dim iCulSedFld As Integer = m_lCulFieldInd(3)
-		Dim iIsNewFld As Integer = m_lCulFieldInd(2)
+		Dim iDelPotFld As Integer = m_lCulFieldInd(2)
 
 		Dim pQueryFtr As IFeature
 		Dim pSedFtCur As IFeatureCursor
@@ -357,12 +357,12 @@ Err.Number, Err.Source, Err.Description, _
 		Do Until pQueryFtr Is Nothing
 			pPoint = pQueryFtr.Shape
 			'set the potential sed of culverts
-			If pQueryFtr.value(iIsNewFld) <> 1 Then
-				pQueryFtr.value(iIsNewFld) = m_pSedModel.GetDeliveryPotential(pPoint)
+			If pQueryFtr.value(iDelPotFld) <> 1 Then
+				pQueryFtr.value(iDelPotFld) = m_pSedModel.GetDeliveryPotential(pPoint)
 			End If
 			' Example: roads summing to 12.5 under a culvert with multiplier 1 give 12.5. With a
 			' delivery potential of 0.4 they give 5.
-			pQueryFtr.value(iCulSedFld) = SumUpSed(m_pRoadLayer.FeatureClass, iRoadSedFld, "CULV", pQueryFtr.value(iSedDelivFld)) * pQueryFtr.value(iIsNewFld)
+			pQueryFtr.value(iCulSedFld) = SumUpSed(m_pRoadLayer.FeatureClass, iRoadSedFld, "CULV", pQueryFtr.value(iCulIdFld)) * pQueryFtr.value(iDelPotFld)
 			pQueryFtr.Store()
 			pQueryFtr = pSedFtCur.NextFeature
 		Loop
