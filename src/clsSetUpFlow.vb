@@ -408,21 +408,21 @@ ErrorHandler:
         Dim cursor As IFeatureCursor
         cursor = m_pRoadLayer.Search(Nothing, False)
         ipThisFeature = cursor.NextFeature
-        Dim lTopPointId As Integer
-        Dim lFromPointId As Integer
+        Dim lFromPointIndex As Integer
+        Dim lToPointIndex As Integer
 
         Dim ipPointColl As IPointCollection
         Dim j As Short
         ipPointColl = New Multipoint
 60:
 61:
-        lTopPointId = m_lRoadFieldInd(3)
+        lFromPointIndex = m_lRoadFieldInd(3)
 62:
-        lFromPointId = m_lRoadFieldInd(4)
+        lToPointIndex = m_lRoadFieldInd(4)
         Dim lMaxUsedId As Integer
 63:
 64:
-        lMaxUsedId = Util.GetMaxOfFields(m_pRoadLayer.FeatureClass, lTopPointId, lFromPointId)
+        lMaxUsedId = Util.GetMaxOfFields(m_pRoadLayer.FeatureClass, lFromPointIndex, lToPointIndex)
 
 65:
         While Not ipThisFeature Is Nothing
@@ -473,12 +473,12 @@ ErrorHandler:
                 ' any other touching road gets it in field 4.
                 If ipLine.FromPoint.Compare(ipPoint) = 0 Then
 87:
-                    If ipThisFeature.Value(lTopPointId) = 0 Then
+                    If ipThisFeature.Value(lFromPointIndex) = 0 Then
 88:
                         ' The id comes from the point's position in the simplified multipoint:
                         ' with a highest used id of 10, the point at j = 2 gets 13. Ids can skip
                         ' numbers where every road at a point was numbered already.
-                        ipThisFeature.Value(lTopPointId) = lMaxUsedId + j + 1
+                        ipThisFeature.Value(lFromPointIndex) = lMaxUsedId + j + 1
 89:
                         ipThisFeature.Store()
 90:
@@ -486,9 +486,9 @@ ErrorHandler:
 91:
                 Else
 92:
-                    If ipThisFeature.Value(lFromPointId) = 0 Then
+                    If ipThisFeature.Value(lToPointIndex) = 0 Then
 93:
-                        ipThisFeature.Value(lFromPointId) = lMaxUsedId + j + 1
+                        ipThisFeature.Value(lToPointIndex) = lMaxUsedId + j + 1
 94:
                         ipThisFeature.Store()
 95:
@@ -518,24 +518,24 @@ ErrorHandler:
 101:
         Dim lChildIndex As Integer
         Dim alChild() As Integer
-        Dim lTopIndex As Integer = m_lRoadFieldInd(3)
+        Dim lFromPointIndex As Integer = m_lRoadFieldInd(3)
 102:
         Dim lIdIndex As Integer = m_lRoadFieldInd(0)
 103:
-        Dim lTopFromPId As Integer
-        Dim lFromFromPId As Integer
-        Dim lParentIdIndex As Integer
+        Dim lPar1Index As Integer
+        Dim lPar2Index As Integer
+        Dim lPar3Index As Integer
         Dim alParent() As Integer
-        Dim lTop As Integer
-        Dim lFrom As Integer
-        Dim lParentId As Integer
-        Dim lFromIndex As Integer = m_lRoadFieldInd(4)
+        Dim lFromPointId As Integer
+        Dim lToPointId As Integer
+        Dim lChildId As Integer
+        Dim lToPointIndex As Integer = m_lRoadFieldInd(4)
 104:
-        lTopFromPId = m_lRoadFieldInd(5)
+        lPar1Index = m_lRoadFieldInd(5)
 105:
-        lFromFromPId = m_lRoadFieldInd(6)
+        lPar2Index = m_lRoadFieldInd(6)
 106:
-        lParentIdIndex = m_lRoadFieldInd(7)
+        lPar3Index = m_lRoadFieldInd(7)
 107:
         lChildIndex = m_lRoadFieldInd(8)
 108:
@@ -548,35 +548,35 @@ ErrorHandler:
 111:
         While Not ipThisFeature Is Nothing
 112:
-            lTop = CInt(ipThisFeature.Value(lTopIndex))
+            lFromPointId = CInt(ipThisFeature.Value(lFromPointIndex))
 113:
-            lFrom = CInt(ipThisFeature.Value(lFromIndex))
+            lToPointId = CInt(ipThisFeature.Value(lToPointIndex))
 114:
             ' This matches on the road's field-3 point id. Slots with no match come back as -1.
-            alParent = FindConnected(lIdIndex, "TOPT = " & lTop)
+            alParent = FindConnected(lIdIndex, "TOPT = " & lFromPointId)
 
 115:
-            If (ipThisFeature.Value(lTopFromPId) <> -1) Then  ' avoid NULL errors
-                ipThisFeature.Value(lTopFromPId) = alParent(0)
+            If (ipThisFeature.Value(lPar1Index) <> -1) Then  ' avoid NULL errors
+                ipThisFeature.Value(lPar1Index) = alParent(0)
             End If
 116:
-            If (ipThisFeature.Value(lFromFromPId) <> -1) Then ' avoid NULL errors 
-                ipThisFeature.Value(lFromFromPId) = alParent(1)
+            If (ipThisFeature.Value(lPar2Index) <> -1) Then ' avoid NULL errors 
+                ipThisFeature.Value(lPar2Index) = alParent(1)
             End If
 117:
-            If (ipThisFeature.Value(lParentIdIndex) <> -1) Then ' avoid NULL errors
-                ipThisFeature.Value(lParentIdIndex) = alParent(2)
+            If (ipThisFeature.Value(lPar3Index) <> -1) Then ' avoid NULL errors
+                ipThisFeature.Value(lPar3Index) = alParent(2)
             End If
 118:
-            alChild = FindConnected(lIdIndex, "FROMPT = " & lFrom)
+            alChild = FindConnected(lIdIndex, "FROMPT = " & lToPointId)
 119:
             ' A result below -1 is reported as more than one child, and field 8 is left as it was.
-            lParentId = ConnectFnct.CheckUniqueChild(alChild)
+            lChildId = ConnectFnct.CheckUniqueChild(alChild)
 120:
-            If (lParentId >= -1) Then
+            If (lChildId >= -1) Then
 121:
                 If (ipThisFeature.Value(lChildIndex) <> -1) Then ' avoid NULL errors
-                    ipThisFeature.Value(lChildIndex) = lParentId
+                    ipThisFeature.Value(lChildIndex) = lChildId
                 End If
 122:
             Else
@@ -653,7 +653,7 @@ ErrorHandler:
         Dim lRSAID As Integer
         Dim lToPointIndex As Integer = m_lRoadFieldInd(4)
 145:
-        Dim lChildId As Integer = m_lRoadFieldInd(9)
+        Dim lCulvIndex As Integer = m_lRoadFieldInd(9)
 146:
 147:
 148:
@@ -672,7 +672,7 @@ ErrorHandler:
         lCulMaxId = Util.GetMaxValue(m_pCulvertLayer.FeatureClass, lCulRSAIDIndex)
 151:
         ' might return -2147483648 if no features are in the culvert dataset
-        If lCulMaxId = -2147483648# Then
+        If lCulMaxId = Integer.MinValue Then
 152:
             lCulMaxId = 0
 153:
@@ -680,16 +680,16 @@ ErrorHandler:
 154:
         Debug.WriteLine("max culv no is now : " & lCulMaxId)
 155:
-        Dim lDownPIndex As Integer
-        Dim lUpPIndex As Integer
-        Dim lUsedCulIndex As Integer
+        Dim lPar1Index As Integer
+        Dim lPar2Index As Integer
+        Dim lPar3Index As Integer
 
 156:
-        lDownPIndex = m_lRoadFieldInd(5)
+        lPar1Index = m_lRoadFieldInd(5)
 157:
-        lUpPIndex = m_lRoadFieldInd(6)
+        lPar2Index = m_lRoadFieldInd(6)
 158:
-        lUsedCulIndex = m_lRoadFieldInd(7)
+        lPar3Index = m_lRoadFieldInd(7)
 159:
 160:
 161:
@@ -815,11 +815,11 @@ ErrorHandler:
 207:
             While Not pFeatureOut Is Nothing
 208:
-                pFeatureOut.Value(lChildId) = lCulvertId
+                pFeatureOut.Value(lCulvIndex) = lCulvertId
 209:
                 pFeatureOut.Store()
 210:
-                ConnectFnct.SetUpstream(lCulvertId, m_pRoadLayer, pFeatureOut, lDownPIndex, lUpPIndex, lUsedCulIndex, lChildId)
+                ConnectFnct.SetUpstream(lCulvertId, m_pRoadLayer, pFeatureOut, lPar1Index, lPar2Index, lPar3Index, lCulvIndex)
 211:
                 ' Removing each handled road shrinks later searches, and the road cannot be
                 ' returned again under another input road.
@@ -864,7 +864,7 @@ ErrorHandler:
 223:
         lRSAIDIndex = m_lRoadFieldInd(0)
 224:
-        Dim lTopPointIndex As Integer = m_lRoadFieldInd(4)
+        Dim lToPointIndex As Integer = m_lRoadFieldInd(4)
 225:
         lFromPointIndex = m_lRoadFieldInd(3)
 226:
@@ -872,20 +872,20 @@ ErrorHandler:
         Dim pFeat As IFeature
         Dim pCursorRoad As IFeatureCursor
         Dim pQf As ISpatialFilter
-        Dim pNewFeature As IFeature
+        Dim pStreamFeature As IFeature
         Dim ipLayerCursor As IFeatureCursor
-        Dim ipSelRoad As IFeatureSelection
+        Dim pStreamSel As IFeatureSelection
         Dim sStreamsSF As String
 
         ' This is the highest point id in fields 3 and 4; MakeFakeBreak numbers new end points
         ' from here.
-        lLastRdId = Util.GetMaxOfFields(m_pRoadLayer.FeatureClass, lFromPointIndex, lTopPointIndex)
+        lLastRdId = Util.GetMaxOfFields(m_pRoadLayer.FeatureClass, lFromPointIndex, lToPointIndex)
 228:
 229:
         lMaxRSAID = Util.GetMaxValue(m_pRoadLayer.FeatureClass, lRSAIDIndex)
 230:
         ' GetMaxValue returns the smallest Integer value when there are no values.
-        If lMaxRSAID = -2147483648# Then
+        If lMaxRSAID = Integer.MinValue Then
 231:
             MsgBox("no roads are present")
 232:
@@ -917,9 +917,9 @@ ErrorHandler:
 248:
         ' The stream layer's selection carries the crossing streams to SplitRoadWithStream, so any
         ' selection on that layer is lost here.
-        ipSelRoad = m_pStreamLayer
+        pStreamSel = m_pStreamLayer
 249:
-        ipSelRoad.Clear()
+        pStreamSel.Clear()
 250:
 251:
         pFeat = pCursorRoad.NextFeature
@@ -932,29 +932,29 @@ ErrorHandler:
             ' selection and its shape used before the next NextFeature call.
             ipLayerCursor = m_pStreamLayer.Search(pQf, True)
 255:
-            pNewFeature = ipLayerCursor.NextFeature
+            pStreamFeature = ipLayerCursor.NextFeature
 256:
-            While Not pNewFeature Is Nothing
+            While Not pStreamFeature Is Nothing
 257:
-                ipSelRoad.Add(pNewFeature)
+                pStreamSel.Add(pStreamFeature)
 258:
                 ' Each crossing stream cuts the road further. The shape is only read back by
                 ' SplitRoadWithStream and is never stored, since the feature is deleted
                 ' afterwards.
-                pFeat.Shape = Me.SplitRoadAtPoint(CType(pNewFeature.Shape, IPolyline), CType(pFeat.Shape, IPolyline))
+                pFeat.Shape = Me.SplitRoadAtPoint(CType(pStreamFeature.Shape, IPolyline), CType(pFeat.Shape, IPolyline))
 259:
-                pNewFeature = ipLayerCursor.NextFeature
+                pStreamFeature = ipLayerCursor.NextFeature
 260:
             End While
 261:
             ' A road that crosses no stream is left as it is.
-            If ipSelRoad.SelectionSet.Count > 0 Then Me.SplitRoadWithStream(ipSelRoad, pFeat, lMaxRSAID, lLastRdId, lRSAIDIndex, lTopPointIndex, lFromPointIndex)
+            If pStreamSel.SelectionSet.Count > 0 Then Me.SplitRoadWithStream(pStreamSel, pFeat, lMaxRSAID, lLastRdId, lRSAIDIndex, lToPointIndex, lFromPointIndex)
 262:
             ' The road is deleted only after its pieces exist as new features with copied
             ' attributes.
-            If ipSelRoad.SelectionSet.Count > 0 Then pFeat.Delete()
+            If pStreamSel.SelectionSet.Count > 0 Then pFeat.Delete()
 263:
-            ipSelRoad.Clear()
+            pStreamSel.Clear()
 264:
             pFeat = pCursorRoad.NextFeature
 265:
@@ -1127,11 +1127,11 @@ ErrorHandler:
 320:
         Dim pPoint As IPoint
         Dim ipRelPoint As IRelationalOperator
-        Dim pStreamFeature As IFeature
+        Dim pRoadFeature As IFeature
         Dim pSourceLine As IPolyline
         Dim pSelSet As ISelectionSet
         Dim pSpFilter As ISpatialFilter
-        Dim pRoadFeature As IFeature
+        Dim pStreamFeature As IFeature
         Dim pLineStreams As IPolyline
         Dim ipSselSet As ISelectionSet
         Dim RetVal As Boolean = False
@@ -1143,7 +1143,7 @@ ErrorHandler:
         ipSselSet.Search(Nothing, False, ipStreamsCursor)
 325:
 326:
-        pRoadFeature = ipStreamsCursor.NextFeature
+        pStreamFeature = ipStreamsCursor.NextFeature
 327:
 328:
         pSpFilter = New SpatialFilter
@@ -1161,20 +1161,20 @@ ErrorHandler:
 338:
         ' This loop runs over the selected stream features. The inner loop runs over the new road
         ' pieces that touch each one.
-        While Not pRoadFeature Is Nothing
+        While Not pStreamFeature Is Nothing
 339:
-            pLineStreams = pRoadFeature.Shape
+            pLineStreams = pStreamFeature.Shape
 340:
             pSpFilter.Geometry = pLineStreams
 341:
             pSelSet.Search(pSpFilter, False, pRoadCursor)
 
 342:
-            pStreamFeature = pRoadCursor.NextFeature
+            pRoadFeature = pRoadCursor.NextFeature
 343:
-            While Not pStreamFeature Is Nothing
+            While Not pRoadFeature Is Nothing
 344:
-                pSourceLine = pStreamFeature.Shape
+                pSourceLine = pRoadFeature.Shape
 345:
                 pPoint = pSourceLine.FromPoint
 346:
@@ -1187,9 +1187,9 @@ ErrorHandler:
                     ' both pieces at a crossing end on the stream they get different ids there,
                     ' e.g. 101 and 102 for a highest id of 100. Steps that link roads by equal
                     ' point ids then do not join them across the stream.
-                    pStreamFeature.Value(lFpx) = lMaxPointId + 1
+                    pRoadFeature.Value(lFpx) = lMaxPointId + 1
 349:
-                    pStreamFeature.Store()
+                    pRoadFeature.Store()
 350:
                     lMaxPointId = lMaxPointId + 1
 351:
@@ -1202,31 +1202,31 @@ ErrorHandler:
 354:
                 If ipRelPoint.Within(pLineStreams) Then
 355:
-                    pStreamFeature.Value(lTpx) = lMaxPointId + 1
+                    pRoadFeature.Value(lTpx) = lMaxPointId + 1
 356:
-                    pStreamFeature.Store()
+                    pRoadFeature.Store()
 357:
                     lMaxPointId = lMaxPointId + 1
 358:
                 End If
 359:
-                pStreamFeature = pRoadCursor.NextFeature
+                pRoadFeature = pRoadCursor.NextFeature
 360:
             End While
 361:
-            pRoadFeature = ipStreamsCursor.NextFeature
+            pStreamFeature = ipStreamsCursor.NextFeature
 362:
         End While
 363:
         ipSselSet = Nothing
 364:
-        pRoadFeature = Nothing
+        pStreamFeature = Nothing
 365:
         pSelSet = Nothing
 366:
         pSpFilter = Nothing
 367:
-        pStreamFeature = Nothing
+        pRoadFeature = Nothing
 368:
         ipStreamsCursor = Nothing
 369:
@@ -1262,11 +1262,11 @@ ErrorHandler:
         Dim CanContinue As Boolean
         Dim colLoc As Collection
         Dim j As Short
-        Dim lRsaidIndex As Integer
+        Dim lFromPointIndex As Integer
         Dim lIdIndex As Integer
         Dim lMaxUsedId As Integer
         Dim i As Long
-        Dim lFromPointIndex As Integer
+        Dim lToPointIndex As Integer
         Dim pFeature As IFeature
         Dim pFeatureCursor As IFeatureCursor
         Dim pQueryFilter As IQueryFilter
@@ -1298,11 +1298,11 @@ ErrorHandler:
 383:
             lIdIndex = m_lRoadFieldInd(0) ' "RSAID")
 384:
-            lRsaidIndex = m_lRoadFieldInd(3)
+            lFromPointIndex = m_lRoadFieldInd(3)
 385:
-            lFromPointIndex = m_lRoadFieldInd(4)
+            lToPointIndex = m_lRoadFieldInd(4)
 386:
-            lMaxUsedId = Util.GetMaxOfFields(m_pRoadLayer.FeatureClass, lRsaidIndex, lFromPointIndex)
+            lMaxUsedId = Util.GetMaxOfFields(m_pRoadLayer.FeatureClass, lFromPointIndex, lToPointIndex)
 387:
             pQueryFilter = New QueryFilter
 388:
@@ -1323,7 +1323,7 @@ ErrorHandler:
 395:
                         lMaxUsedId = lMaxUsedId + 1
 396:
-                        pFeature.Value(lRsaidIndex) = lMaxUsedId
+                        pFeature.Value(lFromPointIndex) = lMaxUsedId
 397:
                         pFeature.Store()
 398:
@@ -1337,11 +1337,11 @@ ErrorHandler:
             CanContinue = pTrackCancel.Continue
             pStepProgressor.Step()
 401:
-            Dim ibr As Boolean
+            Dim bSuccess As Boolean
             ' A cancel drops the unsaved edits, as the dialog's Cancel does.
-            If CanContinue Then ibr = SetNetworkTopology() Else m_pWksEdit.StopEditing(False)
+            If CanContinue Then bSuccess = SetNetworkTopology() Else m_pWksEdit.StopEditing(False)
 402:
-            DisplayErrorReport(ibr)
+            DisplayErrorReport(bSuccess)
 403:
         Else
             ' all process is canceled must stop edit session
@@ -1380,7 +1380,7 @@ ErrorHandler:
         Dim colRecord As Collection
         Dim lToPointId As Integer
         Dim lFromP As Integer
-        Dim lRsaid As Integer = m_lRoadFieldInd(0)
+        Dim lRsaidIndex As Integer = m_lRoadFieldInd(0)
 412:
         lFromP = m_lRoadFieldInd(3)
 413:
@@ -1423,7 +1423,7 @@ ErrorHandler:
 433:
                 colRecord = New Collection
 434:
-                colRecord.Add(p2Feat.Value(lRsaid))
+                colRecord.Add(p2Feat.Value(lRsaidIndex))
 435:
                 pSelSet.Search(Nothing, False, pFeatureCursor)
 436:
@@ -1431,7 +1431,7 @@ ErrorHandler:
 437:
                 While Not pFeat Is Nothing
 438:
-                    colRecord.Add(pFeat.Value(lRsaid))
+                    colRecord.Add(pFeat.Value(lRsaidIndex))
 439:
                     pFeat = pFeatureCursor.NextFeature
 440:
@@ -1508,8 +1508,7 @@ ErrorHandler:
     ''' inserted.
     ''' </summary>
     Private Function SplitRoadsAtExistingCulverts() As Integer()
-        Dim CanUndo As Boolean
-        Dim snapToleranceUnits As esriSnapToleranceUnits
+        Dim bWasEditing As Boolean
         On Error GoTo ErrorHandler
 468:
         Dim i As Short
@@ -1528,7 +1527,7 @@ ErrorHandler:
         Dim pSnapEnv As ISnapEnvironment
         Dim pEditorUid As UID
         Dim iCInsRet As Short
-        Dim x As Integer = m_lCulFieldInd(1)
+        Dim lRemCdIndex As Integer = m_lCulFieldInd(1)
 474:
 475:
         'edit 2003 121002
@@ -1564,13 +1563,13 @@ ErrorHandler:
         pSnapEnv.SnapTolerance = 100
 612:
 613:
-        pSnapEnv.SnapToleranceUnits = snapToleranceUnits
+        pSnapEnv.SnapToleranceUnits = esriSnapToleranceUnits.esriSnapTolerancePixels
 614:
         ' An edit session already open in the Editor is left open. One started here is saved and
         ' closed at the end.
         If pEditor.EditState = esriEditState.esriStateEditing Then
 615:
-            CanUndo = True
+            bWasEditing = True
 616:
         Else
             If pEditor.EditState = esriEditState.esriStateNotEditing Then
@@ -1581,7 +1580,7 @@ ErrorHandler:
 619:
                 pEditor.StartEditing(pDS.Workspace)
 620:
-                CanUndo = False
+                bWasEditing = False
 621:
             End If
         End If
@@ -1602,7 +1601,7 @@ ErrorHandler:
 483:
                 ' Field 1 of the culvert records the insert result: 1 when the road was split, 2
                 ' when it was not.
-                pFeat.Value(x) = iCInsRet
+                pFeat.Value(lRemCdIndex) = iCInsRet
 484:
                 pFeat.Store()
 485:
@@ -1624,7 +1623,7 @@ ErrorHandler:
 622:
         pEditor.StopOperation("Snap Culverts")
 623:
-        If (CanUndo = False) Then
+        If (bWasEditing = False) Then
 624:
             pEditor.StopEditing(True)
 625:
@@ -1669,7 +1668,7 @@ ErrorHandler:
 1114:
             pPointGeom = pPointFeat.ShapeCopy
         Else
-            MsgBox("Error HERE", 0)
+            MsgBox("Error HERE", MsgBoxStyle.OkOnly)
         End If
         If pPointFeat.Shape.IsEmpty = True Then
             MsgBox("Warning: pPointFeat Nothing!")
@@ -1842,9 +1841,9 @@ ErrorHandler:
     ''' </summary>
     Private Function EvaluateCulvertCode() As Boolean
         Dim i As Short
-        Dim lChildIndex As Integer
-        Dim lUsedCulIndex As Integer = m_lCulFieldInd(1)
-        lChildIndex = m_lCulFieldInd(2)
+        Dim lDelPotIndex As Integer
+        Dim lRemCdIndex As Integer = m_lCulFieldInd(1)
+        lDelPotIndex = m_lCulFieldInd(2)
         Dim pLine As IPolyline
         Dim bUsed As Boolean = False
         Dim bInputOnCulvert As Boolean = False
@@ -1921,10 +1920,10 @@ ErrorHandler:
             End If
 
             If (bUsed = True) Then
-                pFeat.Value(lUsedCulIndex) = 0
+                pFeat.Value(lRemCdIndex) = 0
             End If
             If (bInputOnCulvert = True) Then
-                pFeat.Value(lChildIndex) = 1
+                pFeat.Value(lDelPotIndex) = 1
             End If
             pFeat.Store()
             bUsed = False
