@@ -48,10 +48,10 @@ Module ConnectFnct
                 pSegments(i2).Store()
             Next i2
 
-            Dim lParentIDs(2) As Integer
-            lParentIDs(0) = lP1x
-            lParentIDs(1) = lP2x
-            lParentIDs(2) = lP3x
+            Dim lParentIndexes(2) As Integer
+            lParentIndexes(0) = lP1x
+            lParentIndexes(1) = lP2x
+            lParentIndexes(2) = lP3x
             Dim j As Short
             j = 2
             ' Only three parent slots exist, so at most the first three parents are written back.
@@ -60,7 +60,7 @@ Module ConnectFnct
 
             Dim i As Integer
             For i = 0 To j
-                pSource.Value(lParentIDs(i)) = pSegments(i).Value(lIdx)
+                pSource.Value(lParentIndexes(i)) = pSegments(i).Value(lIdx)
                 pSource.Store()
             Next i
         End If
