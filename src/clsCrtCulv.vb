@@ -361,11 +361,11 @@ errHandler:
         Dim pRoadFeature As IFeature
         Dim pRoadPoly(2) As IPolyline
         Dim pCulFeature As IFeature
-        Dim pNewCulFeature As IFeature
-        Dim lTemp As Integer
+        Dim pNewRoadFeature As IFeature
+        Dim lChildID As Integer
         Dim lNewRoadLine As Integer
-        Dim lStrmID As Integer
-        Dim sCulvID As Short
+        Dim lRoadIDx As Integer
+        Dim iRemCd As Short
         Dim lCulFidId As Integer
         Dim lNewCulvID As Integer
         Dim lCulType As Integer
@@ -394,7 +394,7 @@ errHandler:
 1:          pRoadFeature = Util.FindFeatureXPoint((m_pRoadLayer.FeatureClass), m_pNewPoint)
 
 2:          If Not pRoadFeature Is Nothing Then
-3:              lStrmID = m_lRoadFieldInd(0)
+3:              lRoadIDx = m_lRoadFieldInd(0)
 4:              lFNode = m_lRoadFieldInd(3)
 5:              lTNode = m_lRoadFieldInd(4)
 6:              lRoadUp = m_lRoadFieldInd(5)
@@ -409,7 +409,7 @@ errHandler:
 15:             lCulSed = m_lCulFieldInd(3)
 16:             m_pWksEdit.StartEditOperation()
 
-17:             sCulvID = 2
+17:             iRemCd = 2
 18:             pTempLine = pRoadFeature.Shape
 19:             lNewCulvID = Util.GetMaxValue((m_pCulvLayer.FeatureClass), lCulFidId) + 1
 
@@ -431,16 +431,16 @@ errHandler:
                     ' The click is at the segment's end, so the culvert goes on the downstream
                     ' road named in its to-road field.
                     If pRoadPoly(1).Length = 0 Then
-25:                     lTemp = pRoadFeature.Value(lToRoad)
+25:                     lChildID = pRoadFeature.Value(lToRoad)
 
-26:                     If lTemp = -1 Then
+26:                     If lChildID = -1 Then
 27:                         MsgBox("debug message: can't add on top of another culvert")
                             ' A to-road value of -1 is taken as a culvert already at this end, and
                             ' the click is refused.
                             m_pWksEdit.StopEditOperation()
                             Exit Sub
                         Else
-28:                         pRoadFeature = Util.FindOneFeature((m_pRoadLayer.FeatureClass), "RSAID", lTemp)
+28:                         pRoadFeature = Util.FindOneFeature((m_pRoadLayer.FeatureClass), "RSAID", lChildID)
                         End If
 
                     Else
@@ -452,41 +452,41 @@ errHandler:
                         ' original as its upstream road. The new feature is stored, and parents
                         ' are rewired, before the original is reshaped. After this branch, the
                         ' culvert is attached to the downstream piece.
-                        sCulvID = 1
+                        iRemCd = 1
 
                         '--- add the new line to the feature layer ---
-29:                     pNewCulFeature = m_pRoadLayer.FeatureClass.CreateFeature
+29:                     pNewRoadFeature = m_pRoadLayer.FeatureClass.CreateFeature
 
-30:                     pNewCulFeature.Shape = pRoadPoly(1)
+30:                     pNewRoadFeature.Shape = pRoadPoly(1)
 
                         '--- update the attributes of the line ---
-31:                     Util.CopyAllNonRSAtributes(pRoadFeature, pNewCulFeature, m_lRoadFieldInd, m_pRoadLayer.FeatureClass.ShapeFieldName)
+31:                     Util.CopyAllNonRSAtributes(pRoadFeature, pNewRoadFeature, m_lRoadFieldInd, m_pRoadLayer.FeatureClass.ShapeFieldName)
 
 
                         '--- update the RoadID of the new feature ---
-32:                     lNewRoadLine = Util.GetMaxValue((m_pRoadLayer.FeatureClass), lStrmID) + 1
-33:                     pNewCulFeature.Value(lStrmID) = lNewRoadLine
+32:                     lNewRoadLine = Util.GetMaxValue((m_pRoadLayer.FeatureClass), lRoadIDx) + 1
+33:                     pNewRoadFeature.Value(lRoadIDx) = lNewRoadLine
 
 34:                     lNewNode = Util.GetMaxOfFields((m_pRoadLayer.FeatureClass), lFNode, lTNode) + 1
 
-35:                     pNewCulFeature.Value(lToRoad) = pRoadFeature.Value(lToRoad)
-36:                     pNewCulFeature.Value(lRoadCulv) = pRoadFeature.Value(lRoadCulv)
-37:                     pNewCulFeature.Value(lRoadUp) = pRoadFeature.Value(lStrmID) 'copies the rsaid to the up field
-38:                     pNewCulFeature.Value(lTNode) = pRoadFeature.Value(lTNode)
-39:                     pNewCulFeature.Value(lFNode) = lNewNode
-40:                     ConnectFnct.SplitAttrib(pNewCulFeature, pRoadFeature, lRoadSed)
-41:                     pNewCulFeature.Store()
-42:                     m_pRefresh.Add(pNewCulFeature)
+35:                     pNewRoadFeature.Value(lToRoad) = pRoadFeature.Value(lToRoad)
+36:                     pNewRoadFeature.Value(lRoadCulv) = pRoadFeature.Value(lRoadCulv)
+37:                     pNewRoadFeature.Value(lRoadUp) = pRoadFeature.Value(lRoadIDx) 'copies the rsaid to the up field
+38:                     pNewRoadFeature.Value(lTNode) = pRoadFeature.Value(lTNode)
+39:                     pNewRoadFeature.Value(lFNode) = lNewNode
+40:                     ConnectFnct.SplitAttrib(pNewRoadFeature, pRoadFeature, lRoadSed)
+41:                     pNewRoadFeature.Store()
+42:                     m_pRefresh.Add(pNewRoadFeature)
 
                         'Changing the FNodeid on segments 
-                        'upstream of the point to connect to pNewCulFeature
-43:                     ConnectFnct.ChangeOneParent(m_pRoadLayer, pRoadFeature.Value(lToRoad), pRoadFeature.Value(lStrmID), lNewRoadLine, lRoadUp, lRoadUp2, lRoadUp3, lStrmID)
+                        'upstream of the point to connect to pNewRoadFeature
+43:                     ConnectFnct.ChangeOneParent(m_pRoadLayer, pRoadFeature.Value(lToRoad), pRoadFeature.Value(lRoadIDx), lNewRoadLine, lRoadUp, lRoadUp2, lRoadUp3, lRoadIDx)
 
 44:                     pRoadFeature.Shape = pRoadPoly(0)
 45:                     pRoadFeature.Value(lTNode) = lNewNode
 46:                     pRoadFeature.Store()
 47:                     m_pRefresh.Add(pRoadFeature)
-48:                     pRoadFeature = pNewCulFeature
+48:                     pRoadFeature = pNewRoadFeature
 
                     End If
                 End If
@@ -498,7 +498,7 @@ errHandler:
 
 52:             pCulFeature.Shape = m_pNewPoint
 53:             pCulFeature.Value(lCulFidId) = lNewCulvID
-54:             pCulFeature.Value(lCulType) = sCulvID
+54:             pCulFeature.Value(lCulType) = iRemCd
 
 55:             dPercentage = m_pSedModel.GetDeliveryPotential(m_pNewPoint)
 
@@ -528,7 +528,7 @@ errHandler:
 70:     pTempLine = Nothing
 71:     pRoadPoly(0) = Nothing
 72:     pRoadPoly(1) = Nothing
-73:     pNewCulFeature = Nothing
+73:     pNewRoadFeature = Nothing
 74:     pCulFeature = Nothing
 75:     If Not pEditor Is Nothing Then pEditor.StopEditing(True)
 76:     pEditor = Nothing

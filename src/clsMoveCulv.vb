@@ -101,7 +101,7 @@ ErrHandler: HandleError(True, "Class_Terminate " & c_ModuleFileName & " " & GetE
   ''' </summary>
   Dim m_lRoadFieldInd() As Integer
   ''' <summary>
-  ''' Positions 0 to 3 hold the culvert id, down-segment code, delivery potential and sediment
+  ''' Positions 0 to 3 hold the culvert id, removal code, delivery potential and sediment
   ''' fields, in that order.
   ''' </summary>
   Dim m_lCulFieldInd() As Integer
@@ -454,36 +454,36 @@ ERR_MOUSEMOVE:
 
 
   ''' <summary>
-  ''' Relocation runs in two stages. First the old culvert is removed, according to its down-segment
+  ''' Relocation runs in two stages. First the old culvert is removed, according to its removal
   ''' code. Then the target road is cut at the new point and a new culvert is added with the next
   ''' free id. Its sediment is its delivery potential times the sediment production summed over road
   ''' segments whose CULV equals the new culvert id.
   ''' </summary>
   Private Sub ITool_OnMouseUp(ByVal Button As Integer, ByVal Shift As Integer, ByVal X As Integer, ByVal Y As Integer) Implements ESRI.ArcGIS.SystemUI.ITool.OnMouseUp
 
-    Dim lCulId As Integer
-    Dim lDownSeg As Integer
+    Dim lCulIdx As Integer
+    Dim lRemCdx As Integer
     Dim lCulSedx As Integer
     Dim lSedProdx As Integer
     Dim lDelPotx As Integer
-    Dim pStreamPoint As IPoint
+    Dim pOldCulvPoint As IPoint
     Dim dDelPot As Double 'delivery potential
     Dim intI As Short
 
     Dim lRoadIDx As Integer
-    Dim lUpSegx As Integer
-    Dim lDnSegx As Integer
+    Dim lPar2x As Integer
+    Dim lPar3x As Integer
     Dim lCulvx As Integer
     'road side segment field indexes
-    Dim lDnSegJx As Integer
-    Dim lFTypex As Integer
-    Dim lBuffx As Integer
-    Dim lLengthx As Integer
+    Dim lFromPtx As Integer
+    Dim lPar1x As Integer
+    Dim lChildx As Integer
+    Dim lToPtx As Integer
 
     Dim pNewCulvRoad As IFeature
-    ' Becomes the new culvert's down-segment code. It is 1 when the road was split, so a later
+    ' Becomes the new culvert's removal code. It is 1 when the road was split, so a later
     ' removal merges the pieces back, and 2 otherwise.
-    Dim lNewCulvRoad As Short
+    Dim lNewRemCd As Short
     Dim pOldRoad As IFeature
     ' Found within 1e-9 of the drag start, so it must sit on that point.
     Dim pOldCulv As IFeature
@@ -491,15 +491,15 @@ ERR_MOUSEMOVE:
     ' move.
     Dim pNewCulv As IFeature
     ' Last element returned by IdentifyUpperLower after the segments are reunited.
-    Dim pNewParent As IFeature
-    Dim vDownSeg As Object
+    Dim pChild As IFeature
+    Dim vRemCd As Object
 
     Dim pNewRoad As IPolyline
 
     ' Halves from CutPolylineAtPoint. Index 0 runs from the road start to the point and stays on
     ' the old feature. Index 1 runs to the road end and goes to a new feature. A zero length means
     ' the point is at that end.
-    Dim pSewSec(1) As IPolyline
+    Dim pRoadPoly(1) As IPolyline
     ' Replaced by the array IdentifyUpperLower returns, so loops use LBound and UBound rather than
     ' this size.
     Dim pSegments(2) As IFeature
@@ -533,17 +533,17 @@ ERR_MOUSEMOVE:
           'remove the old culvert
           'get indexes of the road attributes
 401:       lRoadIDx = m_lRoadFieldInd(0)
-402:       lDnSegJx = m_lRoadFieldInd(3)
-403:       lLengthx = m_lRoadFieldInd(4)
-404:       lFTypex = m_lRoadFieldInd(5)
-405:       lUpSegx = m_lRoadFieldInd(6)
-406:       lDnSegx = m_lRoadFieldInd(7)
-407:       lBuffx = m_lRoadFieldInd(8)
+402:       lFromPtx = m_lRoadFieldInd(3)
+403:       lToPtx = m_lRoadFieldInd(4)
+404:       lPar1x = m_lRoadFieldInd(5)
+405:       lPar2x = m_lRoadFieldInd(6)
+406:       lPar3x = m_lRoadFieldInd(7)
+407:       lChildx = m_lRoadFieldInd(8)
 408:       lCulvx = m_lRoadFieldInd(9)
 409:       lSedProdx = m_lRoadFieldInd(10)
           'get indexes for the culvert attributes
-410:       lCulId = m_lCulFieldInd(0)
-411:       lDownSeg = m_lCulFieldInd(1)
+410:       lCulIdx = m_lCulFieldInd(0)
+411:       lRemCdx = m_lCulFieldInd(1)
 412:       lDelPotx = m_lCulFieldInd(2)
 413:       lCulSedx = m_lCulFieldInd(3)
 
@@ -551,12 +551,12 @@ ERR_MOUSEMOVE:
 415:       m_pWksEdit.StartEditOperation()
 
           'actually remove the culvert
-418:       pStreamPoint = pOldCulv.Shape
-          ' Down-segment code 0 means the culvert is on a stream, 1 means it split its road, and 2
+418:       pOldCulvPoint = pOldCulv.Shape
+          ' Removal code 0 means the culvert is on a stream, 1 means it split its road, and 2
           ' is the base case.
-          vDownSeg = pOldCulv.Value(lDownSeg)
+          vRemCd = pOldCulv.Value(lRemCdx)
           ' Ends the session without saving and leaves the culvert where it was.
-          If vDownSeg = 0 Then 'the culvert is on a stream, so it can't be disconnected
+          If vRemCd = 0 Then 'the culvert is on a stream, so it can't be disconnected
 
             'should never hit this point as it shoud be safe guarded solely on on mouse down action
 423:         MsgBox("debug mesage: cannot remove this culvert")
@@ -564,25 +564,25 @@ ERR_MOUSEMOVE:
 
 425:         GoTo CleanUp
 
-          ElseIf vDownSeg = 1 Then 'the culvert is on a root road so reconnect it
+          ElseIf vRemCd = 1 Then 'the culvert is on a root road so reconnect it
 
-431:         pSegments = IdentifyUpperLower(m_pRoadLayer, pStreamPoint, lLengthx)
+431:         pSegments = IdentifyUpperLower(m_pRoadLayer, pOldCulvPoint, lToPtx)
 
 438:         Dim pSumGeomBag As IGeometryCollection
 
             'Check to see if they both exist, if not, then conditions have changed while the mouse was down
 440:         If Not pSegments(0) Is Nothing And Not pSegments(1) Is Nothing Then
               'make the new attributes properties
-443:           pSegments(0).Value(lBuffx) = pSegments(1).Value(lBuffx)
+443:           pSegments(0).Value(lChildx) = pSegments(1).Value(lChildx)
 444:           pSegments(0).Value(lCulvx) = pSegments(1).Value(lCulvx)
               'update the uptream-downstream fields
-447:           SetUpstream(pSegments(1).Value(lCulvx), m_pRoadLayer, pSegments(0), lFTypex, lUpSegx, lDnSegx, lCulvx)
+447:           SetUpstream(pSegments(1).Value(lCulvx), m_pRoadLayer, pSegments(0), lPar1x, lPar2x, lPar3x, lCulvx)
               'change the current parent
-451:           ChangeOneParent(m_pRoadLayer, pSegments(1).Value(lBuffx), pSegments(1).Value(lRoadIDx), pSegments(0).Value(lRoadIDx), lFTypex, lUpSegx, lDnSegx, lRoadIDx)
+451:           ChangeOneParent(m_pRoadLayer, pSegments(1).Value(lChildx), pSegments(1).Value(lRoadIDx), pSegments(0).Value(lRoadIDx), lPar1x, lPar2x, lPar3x, lRoadIDx)
 
               'build the union of both segments
 453:           pTopoOp = New Polyline
-              ' Merge case: the buffer, culvert, id and length values of pSegments(1) were read
+              ' Merge case: the child, culvert, id and to point values of pSegments(1) were read
               ' above, before it is deleted below.
               pSumGeomBag = New GeometryBag
               pSumGeomBag.AddGeometry(pSegments(0).Shape)
@@ -590,8 +590,8 @@ ERR_MOUSEMOVE:
 456:           pTopoOp.ConstructUnion(pSumGeomBag)
 457:           pSegments(0).Shape = pTopoOp
 
-              'modify the length
-459:           pSegments(0).Value(lLengthx) = pSegments(1).Value(lLengthx)
+              'modify the to point
+459:           pSegments(0).Value(lToPtx) = pSegments(1).Value(lToPtx)
               'add up the summable attributes
 461:           SumAttrib(pSegments(0), pSegments(1), lSedProdx)
               'save
@@ -614,19 +614,19 @@ ERR_MOUSEMOVE:
 475:
             End If
 
-          ElseIf vDownSeg = 2 Then 'base case
+          ElseIf vRemCd = 2 Then 'base case
 
-480:         pSegments = IdentifyUpperLower(m_pRoadLayer, pStreamPoint, lLengthx)
-481:         ReuniteChild(pSegments, lFTypex, lUpSegx, lDnSegx, lBuffx, lRoadIDx)
+480:         pSegments = IdentifyUpperLower(m_pRoadLayer, pOldCulvPoint, lToPtx)
+481:         ReuniteChild(pSegments, lPar1x, lPar2x, lPar3x, lChildx, lRoadIDx)
             'future option between halves, for now go with the right (final) child
-482:         pNewParent = pSegments(UBound(pSegments))
-483:         If Not pNewParent Is Nothing Then
+482:         pChild = pSegments(UBound(pSegments))
+483:         If Not pChild Is Nothing Then
               'set the new parent's downstream segment field
-484:           SetUpstream(pNewParent.Value(lCulvx), m_pRoadLayer, pNewParent, lFTypex, lUpSegx, lDnSegx, lCulvx)
+484:           SetUpstream(pChild.Value(lCulvx), m_pRoadLayer, pChild, lPar1x, lPar2x, lPar3x, lCulvx)
 486:
 
               'and recalc the sedprod of the new parent
-488:           RecalcSed(pNewParent.Value(lCulvx), lCulSedx, lSedProdx, lDelPotx, m_pRefresh)
+488:           RecalcSed(pChild.Value(lCulvx), lCulSedx, lSedProdx, lDelPotx, m_pRefresh)
             End If
 
 490:         m_pRefresh.Add(pOldCulv.Extent)
@@ -654,28 +654,28 @@ ERR_MOUSEMOVE:
             GoTo CleanUp
           End If
 
-505:       lNewCulvRoad = 2
+505:       lNewRemCd = 2
 
           'create the polyline that is the old road and the previous old (now not) road
 507:       pNewRoad = pOldRoad.Shape
 
           'get the new culvert number
           Dim lNewCulvert As Integer
-510:       lNewCulvert = GetMaxValue(m_pCulvLayer.FeatureClass, lCulId) + 1
+510:       lNewCulvert = GetMaxValue(m_pCulvLayer.FeatureClass, lCulIdx) + 1
 
           'get the new road segment id
           Dim lNewCulvRoadId As Integer
           ' One past the largest value across both fields, so it is unused in either. For example,
-          ' maxima of 41 and 37 give 42. The new piece stores it in the DnSegJx field and the old
-          ' road in the length field.
-          Dim lNewSegNum As Integer
+          ' maxima of 41 and 37 give 42. The new piece stores it in the FROMPT field and the old
+          ' road in the TOPT field.
+          Dim lNewNode As Integer
 
-513:       CutPolylineAtPoint(pNewRoad, m_pNewPoint, pSewSec)  'cut or create the polyline
+513:       CutPolylineAtPoint(pNewRoad, m_pNewPoint, pRoadPoly)  'cut or create the polyline
 
-514:       If pSewSec(0).Length = 0 Then
+514:       If pRoadPoly(0).Length = 0 Then
 
             'get the parent of the target road
-516:         If HasParents(pOldRoad, lFTypex, lUpSegx, lDnSegx) Then
+516:         If HasParents(pOldRoad, lPar1x, lPar2x, lPar3x) Then
 
             Else
 518:           MsgBox("debug message: can't add there")
@@ -685,13 +685,13 @@ ERR_MOUSEMOVE:
 520:           GoTo CleanUp
             End If
 522:
-          ElseIf pSewSec(1).Length = 0 Then
-            ' At a road's end, the Buff field of -1 marks a culvert already there. Any other value
+          ElseIf pRoadPoly(1).Length = 0 Then
+            ' At a road's end, the CHILD field of -1 marks a culvert already there. Any other value
             ' is the RSAID of the downstream segment, which becomes the target.
-            Dim pSewSegx As Integer
+            Dim lChildId As Integer
             'see if there is a culvert there (if so don't do anything)
-525:         pSewSegx = pOldRoad.Value(lBuffx)
-526:         If pSewSegx = -1 Then
+525:         lChildId = pOldRoad.Value(lChildx)
+526:         If lChildId = -1 Then
 527:           MsgBox("debug message: can't add on top of another culvert")
               m_pWksEdit.StopEditOperation()
               m_pWksEdit.UndoEditOperation()
@@ -701,30 +701,30 @@ ERR_MOUSEMOVE:
 
             'if not then prepare the target road for modification
             'find the down segment of the target road
-532:         pOldRoad = FindOneFeature(m_pRoadLayer.FeatureClass, "RSAID", pSewSegx)
+532:         pOldRoad = FindOneFeature(m_pRoadLayer.FeatureClass, "RSAID", lChildId)
 
 535:
 536:
           Else 'do the splitting normal styhle, add both newpoints to the data structure
 
-540:         lNewCulvRoad = 1
+540:         lNewRemCd = 1
             'prepare the new snip
 543:         pNewCulvRoad = m_pRoadLayer.FeatureClass.CreateFeature
 
-            'set the new points shape to pSewSec(1)
-544:         pNewCulvRoad.Shape = pSewSec(1)
+            'set the new points shape to pRoadPoly(1)
+544:         pNewCulvRoad.Shape = pRoadPoly(1)
             'copy over everything except the id field
 546:         CopyAllNonRSAtributes(pOldRoad, pNewCulvRoad, m_lRoadFieldInd, m_pRoadLayer.FeatureClass.ShapeFieldName)
             'add an id
 550:         lNewCulvRoadId = GetMaxValue(m_pRoadLayer.FeatureClass, lRoadIDx) + 1
 551:         pNewCulvRoad.Value(lRoadIDx) = lNewCulvRoadId
-556:         lNewSegNum = GetMaxOfFields(m_pRoadLayer.FeatureClass, lDnSegJx, lLengthx) + 1
+556:         lNewNode = GetMaxOfFields(m_pRoadLayer.FeatureClass, lFromPtx, lToPtx) + 1
             'assign values
-557:         pNewCulvRoad.Value(lBuffx) = pOldRoad.Value(lBuffx)
+557:         pNewCulvRoad.Value(lChildx) = pOldRoad.Value(lChildx)
 558:         pNewCulvRoad.Value(lCulvx) = pOldRoad.Value(lCulvx)
-559:         pNewCulvRoad.Value(lFTypex) = pOldRoad.Value(lRoadIDx)
-560:         pNewCulvRoad.Value(lLengthx) = pOldRoad.Value(lLengthx)
-561:         pNewCulvRoad.Value(lDnSegJx) = lNewSegNum
+559:         pNewCulvRoad.Value(lPar1x) = pOldRoad.Value(lRoadIDx)
+560:         pNewCulvRoad.Value(lToPtx) = pOldRoad.Value(lToPtx)
+561:         pNewCulvRoad.Value(lFromPtx) = lNewNode
             'split the summables
 563:         SplitAttrib(pNewCulvRoad, pOldRoad, lSedProdx)
             'save the edits
@@ -734,10 +734,10 @@ ERR_MOUSEMOVE:
 
             'reconstitute the attributes of the old road due to the cuts
             'fix the upstream down stream stuff
-568:         ChangeOneParent(m_pRoadLayer, pOldRoad.Value(lBuffx), pOldRoad.Value(lRoadIDx), lNewCulvRoadId, lFTypex, lUpSegx, lDnSegx, lRoadIDx)
+568:         ChangeOneParent(m_pRoadLayer, pOldRoad.Value(lChildx), pOldRoad.Value(lRoadIDx), lNewCulvRoadId, lPar1x, lPar2x, lPar3x, lRoadIDx)
             'then change the old road to the new shape
-572:         pOldRoad.Shape = pSewSec(0)
-573:         pOldRoad.Value(lLengthx) = lNewSegNum
+572:         pOldRoad.Shape = pRoadPoly(0)
+573:         pOldRoad.Value(lToPtx) = lNewNode
 574:         pOldRoad.Store()
             ' ChangeOneParent has already moved child links from the old id to the new piece. The
             ' new piece now takes the culvert.
@@ -750,15 +750,15 @@ ERR_MOUSEMOVE:
           End If
 
           'change the downstream segment of the parent to be the new culvert seg
-585:       SetUpstream(lNewCulvert, m_pRoadLayer, pOldRoad, lFTypex, lUpSegx, lDnSegx, lCulvx)
-587:       SevereChild(pOldRoad, m_pRoadLayer, lFTypex, lUpSegx, lDnSegx, lBuffx)
+585:       SetUpstream(lNewCulvert, m_pRoadLayer, pOldRoad, lPar1x, lPar2x, lPar3x, lCulvx)
+587:       SevereChild(pOldRoad, m_pRoadLayer, lPar1x, lPar2x, lPar3x, lChildx)
 
           ' and accout for added length, id, and def
 
 589:       pNewCulv = m_pCulvLayer.FeatureClass.CreateFeature
 590:       pNewCulv.Shape = m_pNewPoint
-591:       pNewCulv.Value(lCulId) = lNewCulvert
-592:       pNewCulv.Value(lDownSeg) = lNewCulvRoad
+591:       pNewCulv.Value(lCulIdx) = lNewCulvert
+592:       pNewCulv.Value(lRemCdx) = lNewRemCd
           'recalc sed production and also set sediment at the culvert, both the latter and sed prod assume the river delivery potential of the stream segment below
 596:       dDelPot = m_pSedModel.GetDeliveryPotential(m_pNewPoint)
 597:       pNewCulv.Value(lDelPotx) = dDelPot
@@ -768,7 +768,7 @@ ERR_MOUSEMOVE:
 
 604:       pNewCulv = FindOneFeature(m_pCulvLayer.FeatureClass, "RSAID", pOldRoad.Value(lCulvx))
 605:       If Not pNewCulv Is Nothing Then
-606:         pNewCulv.Value(lCulSedx) = pNewCulv.Value(lDelPotx) * SumUpSed(m_pRoadLayer.FeatureClass, lSedProdx, "CULV", pNewCulv.Value(lCulId))
+606:         pNewCulv.Value(lCulSedx) = pNewCulv.Value(lDelPotx) * SumUpSed(m_pRoadLayer.FeatureClass, lSedProdx, "CULV", pNewCulv.Value(lCulIdx))
 609:
 610:         pNewCulv.Store()
 611:         m_pRefresh.Add(pNewCulv)
@@ -798,15 +798,15 @@ ERR_MOUSEMOVE:
 CleanUp:
 624: m_bOnCulvert = False
 
-    'Reset the stream point
+    'Reset the old culvert point and the features
 626: pOldCulv = Nothing
 627: pTopoOp = Nothing
-628: pStreamPoint = Nothing
-629: pNewParent = Nothing
+628: pOldCulvPoint = Nothing
+629: pChild = Nothing
 630: pOldRoad = Nothing
 631: pNewRoad = Nothing
-632: pSewSec(0) = Nothing
-633: pSewSec(1) = Nothing
+632: pRoadPoly(0) = Nothing
+633: pRoadPoly(1) = Nothing
 634: pNewCulvRoad = Nothing
 635: pNewCulv = Nothing
 

@@ -381,7 +381,7 @@ L0:
 
         Dim i As Short
         Dim pCulvFeat As IFeature
-        Dim pOldUpstream As IFeature
+        Dim pChild As IFeature
         Dim pRoadGeomColl As IGeometryCollection, pPt As IPoint
         Dim pBarrierFeats() As IFeature
         Dim pTopo As ITopologicalOperator
@@ -397,24 +397,24 @@ L0:
             If Not (pCulvFeat Is Nothing) Then
 
                 'find indexs of needed fields
-                Dim lParent1X As Integer
-                lParent1X = m_pRoadLayer.FeatureClass.FindField("CHILD")
+                Dim lChildx As Integer
+                lChildx = m_pRoadLayer.FeatureClass.FindField("CHILD")
                 Dim lRSAidx As Integer
                 lRSAidx = m_pRoadLayer.FeatureClass.FindField("RSAID")
-                Dim lHydIDx As Integer
-                lHydIDx = m_pRoadLayer.FeatureClass.FindField("CULV")
+                Dim lCulvx As Integer
+                lCulvx = m_pRoadLayer.FeatureClass.FindField("CULV")
 
-                Dim lParent2x As Integer
-                lParent2x = m_pRoadLayer.FeatureClass.FindField("PAR1")
-                Dim lParent3x As Integer
-                lParent3x = m_pRoadLayer.FeatureClass.FindField("PAR2")
-                Dim lParent4x As Integer
-                lParent4x = m_pRoadLayer.FeatureClass.FindField("PAR3")
-                Dim lCulvColorx As Integer
-                lCulvColorx = m_pCulvLayer.FeatureClass.FindField("REMCD")
+                Dim lPar1x As Integer
+                lPar1x = m_pRoadLayer.FeatureClass.FindField("PAR1")
+                Dim lPar2x As Integer
+                lPar2x = m_pRoadLayer.FeatureClass.FindField("PAR2")
+                Dim lPar3x As Integer
+                lPar3x = m_pRoadLayer.FeatureClass.FindField("PAR3")
+                Dim lRemCdx As Integer
+                lRemCdx = m_pCulvLayer.FeatureClass.FindField("REMCD")
 
-                Dim lTopox As Integer
-                lTopox = m_pRoadLayer.FeatureClass.FindField("TOPT")
+                Dim lToPtx As Integer
+                lToPtx = m_pRoadLayer.FeatureClass.FindField("TOPT")
                 Dim lFromPtx As Integer
                 lFromPtx = m_pRoadLayer.FeatureClass.FindField("FROMPT")
                 Dim lSedx As Integer
@@ -431,7 +431,7 @@ L0:
                 pPt = pCulvFeat.Shape
 
                 'jump to the edit case from this point
-                Select Case pCulvFeat.Value(lCulvColorx)
+                Select Case pCulvFeat.Value(lRemCdx)
                     Case 0
                         'cant remove these are parent culvers
                         MsgBox("debug mesage: cannot remove this culvert")
@@ -442,22 +442,22 @@ L0:
                         '1  -- remove the culvert feature point
                         '2. find the highest child of the parent above the culvert
                         '4. delete the road it's parent and the culvert feature - (3 & 1)
-                        pBarrierFeats = IdentifyUpperLower(m_pRoadLayer, pPt, lTopox)
+                        pBarrierFeats = IdentifyUpperLower(m_pRoadLayer, pPt, lToPtx)
                         ' pBarrierFeats(1) is the downstream child
                         ' pBarrierFeats(0) is the upstream parent
                         If Not pBarrierFeats(0) Is Nothing And Not pBarrierFeats(1) Is Nothing Then
                             '5. move upstream parent child fields to downstream child
 
-                            pBarrierFeats(0).Value(lParent1X) = pBarrierFeats(1).Value(lParent1X)
+                            pBarrierFeats(0).Value(lChildx) = pBarrierFeats(1).Value(lChildx)
                             ' The upstream segment takes over the downstream segment's CHILD and
                             ' CULV, so once the downstream one is deleted the merged segment
                             ' drains where it did.
-                            pBarrierFeats(0).Value(lHydIDx) = pBarrierFeats(1).Value(lHydIDx)
+                            pBarrierFeats(0).Value(lCulvx) = pBarrierFeats(1).Value(lCulvx)
 
                             '8. update the direction of the downstream child to upstream
-                            SetUpstream(pBarrierFeats(1).Value(lHydIDx), m_pRoadLayer, pBarrierFeats(0), lParent2x, lParent3x, lParent4x, lHydIDx)
+                            SetUpstream(pBarrierFeats(1).Value(lCulvx), m_pRoadLayer, pBarrierFeats(0), lPar1x, lPar2x, lPar3x, lCulvx)
                             '9.  update the Child/RSAID of the Downstream Child to the parent Child and RSAID
-                            ChangeOneParent(m_pRoadLayer, pBarrierFeats(1).Value(lParent1X), pBarrierFeats(1).Value(lRSAidx), pBarrierFeats(0).Value(lRSAidx), lParent2x, lParent3x, lParent4x, lRSAidx)
+                            ChangeOneParent(m_pRoadLayer, pBarrierFeats(1).Value(lChildx), pBarrierFeats(1).Value(lRSAidx), pBarrierFeats(0).Value(lRSAidx), lPar1x, lPar2x, lPar3x, lRSAidx)
 
 
                             '5. delete the downstream Child
@@ -478,7 +478,7 @@ L0:
                             'the downstream child should be deleted not the union
 
 
-                            pBarrierFeats(0).Value(lTopox) = pBarrierFeats(1).Value(lTopox)
+                            pBarrierFeats(0).Value(lToPtx) = pBarrierFeats(1).Value(lToPtx)
                             'Sums the sediment production and contract
                             SumAttrib(pBarrierFeats(0), pBarrierFeats(1), lSedProdx)
 
@@ -495,7 +495,7 @@ L0:
                             pCulvFeat.Delete()
 
                             'with the culvert removed recalculate the sediment
-                            RecalcSed(pBarrierFeats(0).Value(lHydIDx), lSedx, lSedProdx, lDelPotx, m_pRefresh)
+                            RecalcSed(pBarrierFeats(0).Value(lCulvx), lSedx, lSedProdx, lDelPotx, m_pRefresh)
 
                             'clear the refrsehed area
                             m_pRefresh.Invalidate(esriScreenCache.esriAllScreenCaches)
@@ -513,15 +513,15 @@ L0:
                         '2a.  remove the culvert.
                         '2b.  get the upstream parents
                         '2c.  if the no longer has a culvert it is a parent/child, consolidate the parent with the new child
-                        pBarrierFeats = IdentifyUpperLower(m_pRoadLayer, pPt, lTopox)
-                        ReuniteChild(pBarrierFeats, lParent2x, lParent3x, lParent4x, lParent1X, lRSAidx)
+                        pBarrierFeats = IdentifyUpperLower(m_pRoadLayer, pPt, lToPtx)
+                        ReuniteChild(pBarrierFeats, lPar1x, lPar2x, lPar3x, lChildx, lRSAidx)
 
-                        ' The last element of the array returned by IdentifyUpperLower is used as
-                        ' the upstream feature.
-                        pOldUpstream = pBarrierFeats(UBound(pBarrierFeats))
-                        If Not pOldUpstream Is Nothing Then
-                            SetUpstream(pOldUpstream.Value(lHydIDx), m_pRoadLayer, pOldUpstream, lParent2x, lParent3x, lParent4x, lHydIDx)
-                            RecalcSed(pOldUpstream.Value(lHydIDx), lSedx, lSedProdx, lDelPotx, m_pRefresh)
+                        ' The last element of the array returned by IdentifyUpperLower is the
+                        ' segment leaving the point, the child.
+                        pChild = pBarrierFeats(UBound(pBarrierFeats))
+                        If Not pChild Is Nothing Then
+                            SetUpstream(pChild.Value(lCulvx), m_pRoadLayer, pChild, lPar1x, lPar2x, lPar3x, lCulvx)
+                            RecalcSed(pChild.Value(lCulvx), lSedx, lSedProdx, lDelPotx, m_pRefresh)
                         End If
 
                         'refresh
@@ -553,7 +553,7 @@ L0:
         pCulvFeat = Nothing
         pTopo = Nothing
         pPt = Nothing
-        pOldUpstream = Nothing
+        pChild = Nothing
 
 
         If Not pEditor Is Nothing Then pEditor.StopEditing(True)
