@@ -233,7 +233,7 @@ Module ConnectFnct
             ' no Not-Contiguous field or there is a barrier.
             ReDim aFeatures(0)
             aFeatures(0) = pCptCol.Item(1)
-            IdentifyUpperLower = VB6.CopyArray(aFeatures)
+            IdentifyUpperLower = aFeatures
             GoTo QExit
         End If
 
@@ -259,7 +259,7 @@ Module ConnectFnct
             aFeatures(lReC) = pElex
             lReC = lReC + 1
         Next pElex
-        IdentifyUpperLower = VB6.CopyArray(aFeatures)
+        IdentifyUpperLower = aFeatures
 
         pNxFlt = Nothing
 QExit:

@@ -130,7 +130,7 @@ Herr:
             lArr(2) = pFeatClass.FindField("DELPOT")
             lArr(3) = pFeatClass.FindField("SED")
         End If
-        Return CType(VB6.CopyArray(lArr), Integer())
+        Return lArr
     End Function
     Public Function GetCellValue(ByRef pRasterLayer As IRasterLayer, ByRef pPoint As IPoint) As String
         Dim pPointTmp As IPoint, pArray As IArray
@@ -490,7 +490,7 @@ Herr:
             iIdx = iIdx + 1
 254:        pFeat = pFeatCur.NextFeature
         End While
-256:    FindAllFeaturesXPoint = CType(VB6.CopyArray(pFeatures), IFeature())
+256:    FindAllFeaturesXPoint = pFeatures
         'cleanup the memory used
 257:    pFeatCur = Nothing
 258:    pSpatialFilter = Nothing
@@ -540,7 +540,7 @@ Herr:
             i = i + 1
             pFeature = pFeatureCursor.NextFeature
         End While
-        FindAllFeaturesNearPoint = CType(VB6.CopyArray(pFeatures), IFeature())
+        FindAllFeaturesNearPoint = pFeatures
         'cleanup the memory used
         pFeatureCursor = Nothing
         pSpatialFilter = Nothing

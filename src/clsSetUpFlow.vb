@@ -281,7 +281,7 @@ ErrorHandler:
         If Not (CanContinue And pTrackCancel.Continue) Then GoTo StepFailed
         pStepProgressor.Step()
         ' m_ErLog must be set before DisplayErrorReport reads slot 0.
-        m_ErLog = CType(VB6.CopyArray(SplitRoadsAtExistingCulverts()), Integer())
+        m_ErLog = SplitRoadsAtExistingCulverts()
         i = 5
         pStepProgressor.Message = "Step " & i & " / 6 "
         If Not (CanContinue And pTrackCancel.Continue) Then GoTo StepFailed
@@ -605,7 +605,6 @@ ErrorHandler:
         ' top point id, from point id , parent Id            
         Dim iRet(2) As Integer
 129:
-        Dim iRetCopy() As Integer
         Dim i As Short
         Dim pFeat As IFeature
         Dim pFCur As IFeatureCursor
@@ -633,9 +632,8 @@ ErrorHandler:
 140:
         Next i
 141:
-        iRetCopy = CType(VB6.CopyArray(iRet), Integer())
+        Return iRet
 142:
-        Return iRetCopy
 ErrorHandler:
         ErrorHandling.HandleError(False, "FindConnected " & c_ModuleFileName & " " & ErrorHandling.GetErrorLineNumberString(Erl), Err.Number, Err.Source, Err.Description, 4, 0, 0, 0, 0)
     End Function
@@ -1639,7 +1637,7 @@ ErrorHandler:
 494:
         End If
 495:
-        SplitRoadsAtExistingCulverts = CType(VB6.CopyArray(ErrorLog), Integer())
+        SplitRoadsAtExistingCulverts = ErrorLog
         Exit Function
 ErrorHandler:
         ErrorHandling.HandleError(False, "SplitRoadsAtExistingCulverts " & c_ModuleFileName & " " & ErrorHandling.GetErrorLineNumberString(Erl), Err.Number, Err.Source, Err.Description, 4, 0, 0, 0, 0)

@@ -37,10 +37,6 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
             m_ItemData.GetOrCreateValue(box).TryGetValue(Items(box)(index), data)
             Return data
         End Function
-        Public Function CopyArray(ByVal source As Object) As Object
-            If source Is Nothing Then Return Nothing
-            Return CType(source, Array).Clone()
-        End Function
         Public Function LoadResPicture(ByVal id As Object, ByVal resType As LoadResConstants) As Object
             Dim blank As New Bitmap(16, 16)
             If resType = LoadResConstants.ResBitmap Then Return blank
