@@ -52,7 +52,7 @@ Module ModelUtil
 ' fully updated.
 ErrorHandler:
 
-        MsgBox(("Failed in SetSpatialAnalysisSettings: " & Err.Description))
+        MsgBox("Failed in SetSpatialAnalysisSettings: " & Err.Description)
     End Sub
 
     Public Function GetRasterDataset(ByRef pRasLayer As ESRI.ArcGIS.Carto.IRasterLayer) As ESRI.ArcGIS.Geodatabase.IRasterDataset
@@ -123,7 +123,7 @@ ErrorHandler:
         Exit Function
 
 ErrorHandler:
-        MsgBox(("Failed in getting SpatialAnalyst Setting " & GetErrorLineNumberString(Erl()) & Err.Description))
+        MsgBox("Failed in getting SpatialAnalyst Setting " & GetErrorLineNumberString(Erl()) & Err.Description)
 
 
     End Function
@@ -324,7 +324,7 @@ ErrorHandler:
 
 ' On failure the message names the failing line, and the function returns Nothing.
 ErrorHandler:
-        MsgBox((GetErrorLineNumberString(Erl()) & " " & Err.Description), MsgBoxStyle.Information, "createWorkspaceFeatureClass")
+        MsgBox(GetErrorLineNumberString(Erl()) & " " & Err.Description, MsgBoxStyle.Information, "createWorkspaceFeatureClass")
 
     End Function
 

@@ -525,7 +525,7 @@ L0:
                         End If
 
                         'refresh
-                        m_pRefresh.Add((pCulvFeat.Extent))
+                        m_pRefresh.Add(pCulvFeat.Extent)
 
                         pCulvFeat.Delete()
 

@@ -101,7 +101,7 @@ Friend Class frmChildDec
         'Cycle through the collection and add all items to the undecided list
         For Each colTmp In colDecisions
             'Add the undecided features to the undecided ditch list
-            lsbList1.Items.Add((colTmp.Item(1)))
+            lsbList1.Items.Add(colTmp.Item(1))
             ' Both list boxes must always hold the same number of rows so that row i in one
             ' matches row i in the other. An empty string marks a ditch with no downstream segment
             ' yet.
