@@ -561,7 +561,6 @@ errHandler:
 603:
 604:
         Dim pEnvironment As ISnapEnvironment
-        Dim eSnapUnits As esriSnapToleranceUnits
 
         Dim pUID As New UID
         Dim pDataset As IDataset
@@ -576,7 +575,7 @@ errHandler:
 610:    pEnvironment.AddSnapAgent(m_pSnapAgent)
 611:    pEnvironment.SnapTolerance = 100
 612:
-613:    pEnvironment.SnapToleranceUnits = eSnapUnits
+613:    pEnvironment.SnapToleranceUnits = esriSnapToleranceUnits.esriSnapTolerancePixels
 
 
 614:    If pEditor.EditState = esriEditState.esriStateEditing Then

@@ -417,8 +417,8 @@ ERR_MOUSEDOWN:
       ' Culvert points are added before road lines, so a culvert near the cursor is preferred.
       pSnapEnv.AddSnapAgent(m_pLineSnapAgent)
 611:  pSnapEnv.SnapTolerance = 100
-612:  Dim pSnapType As esriSnapToleranceUnits
-613:  pSnapEnv.SnapToleranceUnits = pSnapType
+612:
+613:  pSnapEnv.SnapToleranceUnits = esriSnapToleranceUnits.esriSnapTolerancePixels
 
       'start editing if you are not, and if v is active and valid
 614:  If pEditor.EditState = esriEditState.esriStateEditing Then
