@@ -309,7 +309,7 @@ lh:
     Public Sub SumAttrib(ByRef pReceiver As ESRI.ArcGIS.Geodatabase.IFeature, _
                          ByRef pContributor As ESRI.ArcGIS.Geodatabase.IFeature, _
                          ByRef lFieldIndex As Integer)
-        Dim dContributor, dReceiver As Double
+        Dim dReceiver As Double
         dReceiver = pReceiver.Value(lFieldIndex)
         pReceiver.Value(lFieldIndex) = dReceiver + pContributor.Value(lFieldIndex)
     End Sub
